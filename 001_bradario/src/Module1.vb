@@ -849,7 +849,7 @@ Module Module1
     ''' Indexed by calendar day from datebeg, up to 11580, the bound shared by the day arrays here.
     ''' </summary>
     Public stock(11580) As use_stockdata
-    Public ralnelin_买卖K线(11580) As z买卖K线
+    Public zqh_买卖K线(11580) As z买卖K线
     ''' <summary>
     ''' After loading, index 1 is the newest bar and iii is the bar count.
     ''' </summary>

@@ -820,16 +820,24 @@ continue7:
         Form1.PictureBox1.CreateGraphics().DrawString(Format(price_120days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Cyan), &H226 * display_x_k, 1, New StringFormat())
         Form1.PictureBox1.CreateGraphics().DrawString(Format(price_250days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Firebrick), &H280 * display_x_k, 1, New StringFormat())
 
-        Form1.Pic_CloseInfo2.CreateGraphics().Clear(Color.White)
+        draw_CloseInfo2(Form1.Pic_CloseInfo2.CreateGraphics())
+    End Sub
 
-        Form1.Pic_CloseInfo2.CreateGraphics().DrawString(stockdate(find_k), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 1, New StringFormat())
-        Form1.Pic_CloseInfo2.CreateGraphics().DrawString(Format(price(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 16 * display_y_k, New StringFormat())
-        Form1.Pic_CloseInfo2.CreateGraphics().DrawString(Format(price_open(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 32 * display_y_k, New StringFormat())
-        Form1.Pic_CloseInfo2.CreateGraphics().DrawString(Format(price_high(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 48 * display_y_k, New StringFormat())
-        Form1.Pic_CloseInfo2.CreateGraphics().DrawString(Format(price_low(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 64 * display_y_k, New StringFormat())
+    ''' <summary>
+    ''' The info box values at find_k: date, close, open, high, low, volume, amount and the change
+    ''' from the bar before. getDrawKlineInfo and both parts' Pic_CloseInfo2.Paint draw through it.
+    ''' </summary>
+    Public Sub draw_CloseInfo2(ByVal g As Graphics)
+        g.Clear(Color.White)
 
-        Form1.Pic_CloseInfo2.CreateGraphics().DrawString(Format(vol2(find_k), "###") + " 手", New Font("Arial", 9), New SolidBrush(Color.Black), 1, 80 * display_y_k, New StringFormat())
-        Form1.Pic_CloseInfo2.CreateGraphics().DrawString(Format(vol3(find_k) / 10000, "###.#") + " 万", New Font("Arial", 9), New SolidBrush(Color.Black), 1, 96 * display_y_k, New StringFormat())
+        g.DrawString(stockdate(find_k), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 1, New StringFormat())
+        g.DrawString(Format(price(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 16 * display_y_k, New StringFormat())
+        g.DrawString(Format(price_open(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 32 * display_y_k, New StringFormat())
+        g.DrawString(Format(price_high(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 48 * display_y_k, New StringFormat())
+        g.DrawString(Format(price_low(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 64 * display_y_k, New StringFormat())
+
+        g.DrawString(Format(vol2(find_k), "###") + " 手", New Font("Arial", 9), New SolidBrush(Color.Black), 1, 80 * display_y_k, New StringFormat())
+        g.DrawString(Format(vol3(find_k) / 10000, "###.#") + " 万", New Font("Arial", 9), New SolidBrush(Color.Black), 1, 96 * display_y_k, New StringFormat())
 
 
         If (price(find_k) > price(find_k + 1)) Then
@@ -839,7 +847,7 @@ continue7:
             Else
                 ms(2) = "+" + Format(mx(1), "###.###") + "%"
             End If
-            Form1.Pic_CloseInfo2.CreateGraphics().DrawString(ms(2), New Font("Arial", 9), New SolidBrush(Color.Red), 1, 112 * display_y_k, New StringFormat())
+            g.DrawString(ms(2), New Font("Arial", 9), New SolidBrush(Color.Red), 1, 112 * display_y_k, New StringFormat())
         Else
             mx(1) = (100 * (-price(find_k) + price(find_k + 1)) / price(find_k + 1))
             If (mx(1) > 1.0) Then
@@ -847,9 +855,130 @@ continue7:
             Else
                 ms(2) = "-" + Format(mx(1), "###.###") + "%"
             End If
-            Form1.Pic_CloseInfo2.CreateGraphics().DrawString(ms(2), New Font("Arial", 9), New SolidBrush(Color.Green), 1, 112 * display_y_k, New StringFormat())
+            g.DrawString(ms(2), New Font("Arial", 9), New SolidBrush(Color.Green), 1, 112 * display_y_k, New StringFormat())
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' The caption of each row of the info box, at the heights draw_CloseInfo2 writes the values.
+    ''' </summary>
+    Public Sub draw_CloseInfo1(ByVal g As Graphics)
+        Dim i As Integer
+        Dim caption() As String = {"日期", "收盘", "开盘", "最高", "最低", "成交量", "成交额", "涨跌幅"}
+
+        g.Clear(Color.White)
+        For i = 0 To 7
+            g.DrawString(caption(i), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 1 + 16 * i * display_y_k, New StringFormat())
+        Next i
+    End Sub
+
+    ''' <summary>
+    ''' The x of bar k as Paint places it: bar draw_beg at x00, each older bar one step to the left.
+    ''' </summary>
+    Public Function i_x(ByVal k As Long) As Integer
+        i_x = x00 - (k - draw_beg) * picture_step
+    End Function
+
+    ''' <summary>
+    ''' Panel n (2: line1 to line2, 3: line2 to the bottom) is painted again by PictureBox1's Paint,
+    ''' which draws the indicator that pic2_indexname or pic3_indexname names there.
+    ''' </summary>
+    Sub 重画指标区(ByVal n As Integer)
+        If n = 2 Then
+            Form1.PictureBox1.Invalidate(New Rectangle(0, Form1.line1.Top, view_x, Form1.line2.Top - Form1.line1.Top))
+        Else
+            Form1.PictureBox1.Invalidate(New Rectangle(0, Form1.line2.Top, view_x, view_y - Form1.line2.Top))
+        End If
+        Form1.PictureBox1.Update()
+    End Sub
+
+    Public Sub draw_metadata_buy(ByVal n As Integer)
+        重画指标区(n)
+    End Sub
+
+    Public Sub draw_metadata_sale(ByVal n As Integer)
+        重画指标区(n)
+    End Sub
+
+    Public Sub draw_vol2(ByVal n As Integer)
+        重画指标区(n)
+    End Sub
+
+    Public Sub draw_vol3(ByVal n As Integer)
+        重画指标区(n)
+    End Sub
+
+    Public Sub draw_买卖K线(ByVal n As Integer)
+        重画指标区(n)
+    End Sub
+
+    ''' <summary>
+    ''' Moves the view n bars: positive to older bars (as Left moves find_k), negative to newer.
+    ''' draw_beg stays between the newest bar 1 and the oldest bar iii.
+    ''' </summary>
+    Sub K线移动(ByVal n As Integer)
+        draw_beg = draw_beg + n
+        If draw_beg > iii Then draw_beg = iii
+        If draw_beg < 1 Then draw_beg = 1
+    End Sub
+
+    Public Sub 渐快式左移()
+        K线移动(n_移动K线速率)
+    End Sub
+
+    Public Sub 渐快式右移()
+        K线移动(-n_移动K线速率)
+    End Sub
+
+    Public Sub 大渐快式左移()
+        K线移动(5 * n_移动K线速率)
+    End Sub
+
+    Public Sub 大渐快式右移()
+        K线移动(-5 * n_移动K线速率)
+    End Sub
+
+    Public Sub 上页()
+        K线移动(view_i)
+        RefreshScreen()
+    End Sub
+
+    Public Sub 下页()
+        K线移动(-view_i)
+        RefreshScreen()
+    End Sub
+
+    '放大、缩小：Paint 所列的K线宽度
+    Public K线宽度() As Integer = {1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 14, 18, 22}
+
+    Public Sub 向上()
+        Dim i As Integer
+        For i = 0 To K线宽度.Length - 1
+            If K线宽度(i) > picture_step Then picture_step = K线宽度(i) : Exit For
+        Next i
+        RefreshScreen()
+    End Sub
+
+    Public Sub 向下()
+        Dim i As Integer
+        For i = K线宽度.Length - 1 To 0 Step -1
+            If K线宽度(i) < picture_step Then picture_step = K线宽度(i) : Exit For
+        Next i
+        RefreshScreen()
+    End Sub
+
+    ''' <summary>
+    ''' The main page the program opens on: sh1a0001 at the start's period, cursor off, newest bars
+    ''' in view (Data_Initialize sets draw_beg to 1).
+    ''' </summary>
+    Public Sub 返回上一主页()
+        jet_10000_beginset7()
+        stockcode = "sh1a0001"
+        get_snamei(stockcode)
+        FindPriceState = False
+        Data_Initialize(stockcode, fq_开关, zq_开关)
+        RefreshScreen()
     End Sub
 
     Public Sub Data_Initialize(ByVal tcode As String, ByVal t复权 As String, ByVal t周期 As String)

@@ -58,6 +58,103 @@ Module Module5
 
     End Sub
 
+    Public Sub jet_10000_beginset6()
+        '作图初始设置：每根K线8个像素，1 = 设计器的布局
+        picture_step = 8
+        display_x_k = 1
+        display_y_k = 1
+    End Sub
+
+    Public Sub jet_10000_beginset7()
+        '开始时的周期、复权和标题
+        zq_开关 = "日"
+        fq_开关 = "复权"
+        pic1_indexname = "养老金大盘分析系统日K"
+        str标题 = pic1_indexname
+    End Sub
+
+    Public Sub jet_10000_beginset8()
+        '二号窗、三号窗的指标，输入vol/amount时先改二号窗
+        pic2_indexname = "买卖K线"
+        pic3_indexname = "成交量"
+        index_区域_control = 2
+    End Sub
+
+    Public Sub jet_10000_beginset9()
+        换行符 = vbCrLf
+        version_number = "养老金大盘分析系统 V6.0"
+    End Sub
+
+    ''' <summary>
+    ''' Datenewest_i is the day offset from datebeg of the last record with a close in
+    ''' new_data_free\sh1a0001. Record k is day mid_iii + k; a short last record (24 bytes) counts.
+    ''' </summary>
+    Public Sub get_Datenewest_i()
+        Dim k As Integer
+        Dim b() As Byte = IO.File.ReadAllBytes(mypath & "\Data\new_data_free\sh1a0001")
+
+        Datenewest_i = 0
+        For k = 1 To (b.Length + 14) \ 38
+            If BitConverter.ToSingle(b, (k - 1) * 38 + 12) > 0.001 Then
+                Datenewest_i = DateDiff("d", datebeg, datemid) + k
+            End If
+        Next k
+    End Sub
+
+    ''' <summary>
+    ''' 买卖K线: Line2 is the 18-bar and Line1 the 30-bar average of the typical price ema_x, both
+    ''' stored at the bar's day offset from datebeg, the index Paint reads.
+    ''' </summary>
+    Public Sub get_买卖K线()
+        Dim i, d As Integer
+
+        get_ema_x()
+        计算_ema(18)
+        For i = 1 To iii
+            ema_18(i) = ema_0(i)
+        Next i
+        计算_ema(30)
+        For i = 1 To iii
+            ema_30(i) = ema_0(i)
+            datebeg_x = stockdate(i)
+            d = datebeg_x.ToOADate - datebeg.ToOADate
+            zqh_买卖K线(d).Line1 = ema_30(i)
+            zqh_买卖K线(d).Line2 = ema_18(i)
+        Next i
+    End Sub
+
+    ''' <summary>
+    ''' Finds tcode in the code list whatever its case. sname(snamei) then holds the list's code and
+    ''' name and get_snamei_on is 1; a code not in the list leaves get_snamei_on at 0.
+    ''' </summary>
+    Public Sub get_snamei(ByVal tcode As String)
+        Dim i As Integer
+
+        get_snamei_on = 0
+        For i = 1 To codelist_iii
+            If LCase(codelist(i).code) = LCase(tcode) Then
+                snamei = i
+                sname(snamei).code = codelist(i).code
+                sname(snamei).name = codelist(i).name
+                get_snamei_on = 1
+                Exit For
+            End If
+        Next i
+    End Sub
+
+    ''' <summary>
+    ''' The start shared by 001's Form1 and 002's FormSerial: the code list, the start-up check
+    ''' (install dialog until data is installed), then the main page.
+    ''' </summary>
+    Public Sub 系统启动()
+        ' Mono may paint Form1 while the start-up's dialogs are open, so the drawing steps come first.
+        jet_10000_beginset6()
+        mypath = My.Application.Info.DirectoryPath
+        get_codelist()
+        forzsh_beg()
+        返回上一主页()
+    End Sub
+
     Public Sub get_week_position()
         Dim mydate(10), mydate2(10) As Date
         Dim i, j, k, n As Integer

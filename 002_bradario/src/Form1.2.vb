@@ -13,6 +13,14 @@ Partial Public Class Form1
 
     End Sub
 
+    Private Sub Pic_CloseInfo1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Pic_CloseInfo1.Paint
+        draw_CloseInfo1(e.Graphics)
+    End Sub
+
+    Private Sub Pic_CloseInfo2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Pic_CloseInfo2.Paint
+        draw_CloseInfo2(e.Graphics)
+    End Sub
+
     Private Sub Form1_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         Dim s_input As String
@@ -140,7 +148,7 @@ Partial Public Class Form1
 
                                 ' The file name is the code itself, with no extension. If it is
                                 ' missing, the current chart stays as it is.
-                                If System.IO.File.Exists(mypath & "\data\new_data\" & stockcode) Then '判断文件是否存在
+                                If System.IO.File.Exists(mypath & "\data\new_data_free\" & stockcode) Then '判断文件是否存在
 
                                     ' This updates snamei, so later F8 and "vol" reloads, which
                                     ' use sname(snamei).code, target this security.
