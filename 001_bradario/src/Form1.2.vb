@@ -238,7 +238,7 @@ Partial Public Class Form1
                                 End If
                             End If
                             ' A code with no local data file leaves the current chart unchanged.
-                            If IO.File.Exists(mypath & "\data\new_data_free\" & stockcode) = True Then
+                            If IO.File.Exists(mypath & "\data\new_data_free\" & LCase(stockcode)) = True Then
                                 ' get_snamei runs before Data_Initialize loads the new code.
                                 Call get_snamei(stockcode)
                                 FindPriceState = False '关闭find_price模式

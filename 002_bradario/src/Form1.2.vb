@@ -148,7 +148,7 @@ Partial Public Class Form1
 
                                 ' The file name is the code itself, with no extension. If it is
                                 ' missing, the current chart stays as it is.
-                                If System.IO.File.Exists(mypath & "\data\new_data_free\" & stockcode) Then '判断文件是否存在
+                                If System.IO.File.Exists(mypath & "\data\new_data_free\" & LCase(stockcode)) Then '判断文件是否存在
 
                                     ' This updates snamei, so later F8 and "vol" reloads, which
                                     ' use sname(snamei).code, target this security.
