@@ -32,9 +32,10 @@ Public Class 安装Tests
         Assert.That(IO.File.ReadAllLines(mypath & "\Data\new_data_free\metadata.txt"), Iz.EqualTo({"5300,0.5,0.25", "11000,0.9,0.125"}))
         Assert.That(IO.File.ReadAllText(mypath & "\Data\MetaData\jet.ralnelin"), Does.StartWith("sh1a0001,11000"))
 
+        Assert.That(metadata_buy(11000), Iz.EqualTo(0.9F))
+        Datenewest_i = 0
         forzsh_beg()
         Assert.That(Datenewest_i, Iz.EqualTo(11000))
-        Assert.That(metadata_buy(11000), Iz.EqualTo(0.9F))
         u_期限 = 11580
         Data_Initialize("sh1a0001", "复权", "日")
         Assert.That(iii, Iz.EqualTo(2))

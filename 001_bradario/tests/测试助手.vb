@@ -24,7 +24,6 @@ Public Module 测试助手
         生成收盘数据(f, 5000, 11570)
         Global.bradario.My.MyProject.Forms.Form数据安装.数据安装(f)
         get_codelist()
-        forzsh_beg()
         u_期限 = 11580
         样本已安装 = True
     End Sub
