@@ -75,6 +75,8 @@ Module Module5
 
     Public Sub jet_10000_beginset8()
         '二号窗、三号窗的指标，输入vol/amount时先改二号窗
+        ' Not the metadata panels: they read the date of bar find_k, which a start with no bars
+        ' (u_期限 = 0) does not have.
         pic2_indexname = "买卖K线"
         pic3_indexname = "成交量"
         index_区域_control = 2
