@@ -153,7 +153,7 @@ Partial Public Class Form1
                             End If
                             ' The cap on find_k applies only while i_x(iii) is below 1.
                             If find_k > draw_beg + view_i - 1 - picture_beg AndAlso i_x(iii) < 1 Then
-                                find_k = draw_beg + view_i - picture_beg
+                                find_k = draw_beg + view_i - 1 - picture_beg
                             End If
                             getDrawKlineInfo()
                         End If

@@ -93,6 +93,7 @@ Partial Public Class Form1
 
         e.Graphics.DrawLine(myPen, 0, XLine.xline31_y, view_x, XLine.xline31_y)
         e.Graphics.DrawLine(myPen, 0, XLine.xline30_y, view_x, XLine.xline30_y)
+        myPen.Dispose()
 
         ' picture_b is half a candle body in pixels for the current step. Example: step 14 gives
         ' picture_b 6, a 12-px body with 2 px between bodies. A step not listed here leaves

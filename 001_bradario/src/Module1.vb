@@ -439,7 +439,6 @@ Module Module1
 
         GraphicsObj = Form1.PictureBox1.CreateGraphics
         GraphicsObj.DrawLine(MyPen, X1, Y1, X2, Y2)
-        GraphicsObj.DrawLine(MyPen, 100, 200, X2, Y2)
 
         GraphicsObj.Dispose()
         MyPen.Dispose()
@@ -462,15 +461,6 @@ Module Module1
         g1.DrawLine(mypen, 0, XLine.xline30_y, view_x, XLine.xline30_y)
         g1.Dispose()
         mypen.Dispose()
-
-        Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Red, 0, 0, Form1.PictureBox1.Width, Form1.PictureBox1.Height)
-        ' 用指定的颜色和坐标画一条线
-        Form1.PictureBox1.CreateGraphics().FillRectangle(Brushes.Red, 0, 0, 100, 100)
-        ' 用指定的颜色，坐标、长度和宽度，画一个矩形
-        Form1.PictureBox1.CreateGraphics().DrawRectangle(Pens.Red, 100, 100, 200, 200)
-        Form1.PictureBox1.CreateGraphics().FillEllipse(Brushes.Red, 200, 200, 300, 300)
-        ' 填充指定颜色椭圆
-        Form1.PictureBox1.CreateGraphics().DrawEllipse(Pens.Red, 300, 300, 400, 400)
 
     End Sub
     Public sse(10) As String
@@ -517,10 +507,10 @@ Module Module1
             Dim rd As New IO.BinaryReader(fs)
             Dim fs1len As Long
 
-            ' Records are 38 bytes: six Singles (24) plus Int16, Int32 and Int64 (14). Adding
-            ' 0.49999 before the Long conversion counts a short last record. Example: 100 bytes
-            ' gives 2.63 + 0.49999, which is 3 records, while exactly 76 bytes gives 2.
-            fs1len = fs.Length / 38 + 0.49999
+            ' Records are 38 bytes: six Singles (24) plus Int16, Int32 and Int64 (14). A short
+            ' last record counts when it holds the six Singles. Example: 100 bytes gives 3
+            ' records, while 76 or 90 bytes gives 2.
+            fs1len = (fs.Length + 14) \ 38
 
 
             k1 = 0

@@ -620,6 +620,9 @@ L0:
 
         Dim i1 As Integer, i8 As Integer
         Dim mpen As New Pen(Color.DimGray, 1)
+        ' One Graphics and one font for every stroke below, released at the end.
+        Dim g As Graphics = Form1.PictureBox1.CreateGraphics()
+        Dim myfont As New Font("Arial", 9)
 
 
         If find_k < 1 Then
@@ -630,11 +633,11 @@ L0:
 
 
         FindpriceLine_x = i_x(find_k)
-        Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Yellow, FindpriceLine_x, FindpriceLine_y1, FindpriceLine_x, FindpriceLine_y2)
+        g.DrawLine(Pens.Yellow, FindpriceLine_x, FindpriceLine_y1, FindpriceLine_x, FindpriceLine_y2)
 
         If find_k_擦除 <> find_k Then
             mi(1) = i_x(find_k_擦除)
-            Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Black, mi(1), FindpriceLine_y1, mi(1), FindpriceLine_y2)
+            g.DrawLine(Pens.Black, mi(1), FindpriceLine_y1, mi(1), FindpriceLine_y2)
             mpen.DashStyle = Drawing2D.DashStyle.Dot
 
             If FindpriceLine_x < mi(1) Then
@@ -644,14 +647,14 @@ L0:
                 mi(4) = (FindpriceLine_x + 2 * picture_step)
                 mi(3) = (mi(1) - 2 * picture_step)
             End If
-            Form1.PictureBox1.CreateGraphics().DrawLine(mpen, mi(3), XLine.Xline11_y, mi(4), XLine.Xline11_y)
-            Form1.PictureBox1.CreateGraphics().DrawLine(mpen, mi(3), XLine.Xline12_y, mi(4), XLine.Xline12_y)
-            Form1.PictureBox1.CreateGraphics().DrawLine(mpen, mi(3), XLine.Xline13_y, mi(4), XLine.Xline13_y)
+            g.DrawLine(mpen, mi(3), XLine.Xline11_y, mi(4), XLine.Xline11_y)
+            g.DrawLine(mpen, mi(3), XLine.Xline12_y, mi(4), XLine.Xline12_y)
+            g.DrawLine(mpen, mi(3), XLine.Xline13_y, mi(4), XLine.Xline13_y)
 
-            Form1.PictureBox1.CreateGraphics().DrawLine(mpen, mi(3), XLine.xline21_y, mi(4), XLine.xline21_y)
-            Form1.PictureBox1.CreateGraphics().DrawLine(mpen, mi(3), XLine.xline20_y, mi(4), XLine.xline20_y)
-            Form1.PictureBox1.CreateGraphics().DrawLine(mpen, mi(3), XLine.xline31_y, mi(4), XLine.xline31_y)
-            Form1.PictureBox1.CreateGraphics().DrawLine(mpen, mi(3), XLine.xline30_y, mi(4), XLine.xline30_y)
+            g.DrawLine(mpen, mi(3), XLine.xline21_y, mi(4), XLine.xline21_y)
+            g.DrawLine(mpen, mi(3), XLine.xline20_y, mi(4), XLine.xline20_y)
+            g.DrawLine(mpen, mi(3), XLine.xline31_y, mi(4), XLine.xline31_y)
+            g.DrawLine(mpen, mi(3), XLine.xline30_y, mi(4), XLine.xline30_y)
 
             '重画Kline白印
             Dim x1 As Integer, y1 As Integer, y2 As Integer, y3 As Integer, y4 As Integer
@@ -672,37 +675,37 @@ L0:
 
                 If price_open(i8 + i1) <= price(i8 + i1) Then
 
-                    Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Red, x1, y3, x1, y4)
+                    g.DrawLine(Pens.Red, x1, y3, x1, y4)
                     mi(1) = x1 - picture_b
                     mi(2) = y2
                     mi(3) = (2 * picture_b)
                     mi(4) = y1 - y2
 
                     If mi(4) <> 0 And (picture_b > 0) Then
-                        Form1.PictureBox1.CreateGraphics().FillRectangle(Brushes.Red, mi(1), mi(2), mi(3), mi(4))
+                        g.FillRectangle(Brushes.Red, mi(1), mi(2), mi(3), mi(4))
                     Else
                         mi(5) = x1 + picture_b
                         If mi(1) = mi(5) Then
-                            Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Red, mi(1), mi(2), mi(5) + 1, mi(2))
+                            g.DrawLine(Pens.Red, mi(1), mi(2), mi(5) + 1, mi(2))
                         Else
-                            Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Red, mi(1), mi(2), mi(5), mi(2))
+                            g.DrawLine(Pens.Red, mi(1), mi(2), mi(5), mi(2))
                         End If
                     End If
                 Else
-                    Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Lime, x1, y3, x1, y4)
+                    g.DrawLine(Pens.Lime, x1, y3, x1, y4)
                     mi(1) = x1 - picture_b
                     mi(2) = y1
                     mi(3) = (2 * picture_b)
                     mi(4) = y2 - y1
 
                     If mi(4) <> 0 And (picture_b > 0) Then
-                        Form1.PictureBox1.CreateGraphics().FillRectangle(Brushes.Lime, mi(1), mi(2), mi(3), mi(4))
+                        g.FillRectangle(Brushes.Lime, mi(1), mi(2), mi(3), mi(4))
                     Else
                         mi(5) = x1 + picture_b
                         If mi(1) = mi(5) Then
-                            Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Lime, mi(1), mi(2), mi(5) + 1, mi(2))
+                            g.DrawLine(Pens.Lime, mi(1), mi(2), mi(5) + 1, mi(2))
                         Else
-                            Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Lime, mi(1), mi(2), mi(5), mi(2))
+                            g.DrawLine(Pens.Lime, mi(1), mi(2), mi(5), mi(2))
                         End If
                     End If
                 End If
@@ -712,7 +715,7 @@ L0:
                 y2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_5days(i8 + 1 + i1)
                 If i8 + i1 + 1 + 5 < iii Then
                     If y1 > XLine.Xline11_y And y2 > XLine.Xline11_y And y1 < Form1.line1.Top And y2 < Form1.line1.Top Then
-                        Form1.PictureBox1.CreateGraphics().DrawLine(Pens.White, x1, y1, x1 - picture_step, y2)
+                        g.DrawLine(Pens.White, x1, y1, x1 - picture_step, y2)
                     End If
                 End If
 
@@ -721,7 +724,7 @@ L0:
                 y2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_10days(i8 + 1 + i1)
                 If i8 + i1 + 1 + 10 < iii Then
                     If y1 > XLine.Xline11_y And y2 > XLine.Xline11_y And y1 < Form1.line1.Top And y2 < Form1.line1.Top Then
-                        Form1.PictureBox1.CreateGraphics().DrawLine(Pens.LightSkyBlue, x1, y1, x1 - picture_step, y2)
+                        g.DrawLine(Pens.LightSkyBlue, x1, y1, x1 - picture_step, y2)
                     End If
                 End If
 
@@ -730,7 +733,7 @@ L0:
                 y2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_30days(i8 + 1 + i1)
                 If i8 + i1 + 1 + 30 < iii Then
                     If y1 > XLine.Xline11_y And y2 > XLine.Xline11_y And y1 < Form1.line1.Top And y2 < Form1.line1.Top Then
-                        Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Lime, x1, y1, x1 - picture_step, y2)
+                        g.DrawLine(Pens.Lime, x1, y1, x1 - picture_step, y2)
                     End If
                 End If
 
@@ -739,7 +742,7 @@ L0:
                 y2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_60days(i8 + 1 + i1)
                 If i8 + i1 + 1 + 60 < iii Then
                     If y1 > XLine.Xline11_y And y2 > XLine.Xline11_y And y1 < Form1.line1.Top And y2 < Form1.line1.Top Then
-                        Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Fuchsia, x1, y1, x1 - picture_step, y2)
+                        g.DrawLine(Pens.Fuchsia, x1, y1, x1 - picture_step, y2)
                     End If
                 End If
 
@@ -749,7 +752,7 @@ L0:
                 y2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_120days(i8 + 1 + i1)
                 If i8 + i1 + 1 + 120 < iii Then
                     If y1 > XLine.Xline11_y And y2 > XLine.Xline11_y And y1 < Form1.line1.Top And y2 < Form1.line1.Top Then
-                        Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Cyan, x1, y1, x1 - picture_step, y2)
+                        g.DrawLine(Pens.Cyan, x1, y1, x1 - picture_step, y2)
                     End If
                 End If
 
@@ -758,7 +761,7 @@ L0:
                 y2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_250days(i8 + 1 + i1)
                 If i8 + i1 + 1 + 250 < iii Then
                     If y1 > XLine.Xline11_y And y2 > XLine.Xline11_y And y1 < Form1.line1.Top And y2 < Form1.line1.Top Then
-                        Form1.PictureBox1.CreateGraphics().DrawLine(Pens.Firebrick, x1, y1, x1 - picture_step, y2)
+                        g.DrawLine(Pens.Firebrick, x1, y1, x1 - picture_step, y2)
                     End If
                 End If
 
@@ -769,12 +772,12 @@ continue7:
             mi(2) = 420 * display_x_k
             mi(3) = Form1.line1.Top + 1 * display_y_k
             mi(4) = 15 * display_y_k
-            Form1.PictureBox1.CreateGraphics().FillRectangle(Brushes.Black, mi(1), mi(3), mi(2), mi(4))
+            g.FillRectangle(Brushes.Black, mi(1), mi(3), mi(2), mi(4))
             mi(1) = 220 * display_x_k
             mi(2) = 420 * display_x_k
             mi(3) = Form1.line2.Top + 1 * display_y_k
             mi(4) = 15 * display_y_k
-            Form1.PictureBox1.CreateGraphics().FillRectangle(Brushes.Black, mi(1), mi(3), mi(2), mi(4))
+            g.FillRectangle(Brushes.Black, mi(1), mi(3), mi(2), mi(4))
 
             Select Case pic2_indexname
                 Case "metadata_buy"
@@ -806,21 +809,26 @@ continue7:
         '画K线
         mi(1) = 730 * display_x_k
         mi(2) = 15 * display_y_k
-        Form1.PictureBox1.CreateGraphics().FillRectangle(Brushes.Black, 1, 1, mi(1), mi(2))
+        g.FillRectangle(Brushes.Black, 1, 1, mi(1), mi(2))
         If get_snamei_on = 0 Then
-            Form1.PictureBox1.CreateGraphics().DrawString(stockcode, New Font("Arial", 9), New SolidBrush(Color.Red), 1, 1, New StringFormat())
+            g.DrawString(stockcode, myfont, Brushes.Red, 1, 1)
         Else
-            Form1.PictureBox1.CreateGraphics().DrawString(sname(snamei).name, New Font("Arial", 9), New SolidBrush(Color.Red), 1, 1, New StringFormat())
+            g.DrawString(sname(snamei).name, myfont, Brushes.Red, 1, 1)
         End If
         '5、10、30、60、120、250
-        Form1.PictureBox1.CreateGraphics().DrawString(Format(price_5days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.White), &HBE * display_x_k, 1, New StringFormat())
-        Form1.PictureBox1.CreateGraphics().DrawString(Format(price_10days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.LightSkyBlue), &H118 * display_x_k, 1, New StringFormat())
-        Form1.PictureBox1.CreateGraphics().DrawString(Format(price_30days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Lime), &H172 * display_x_k, 1, New StringFormat())
-        Form1.PictureBox1.CreateGraphics().DrawString(Format(price_60days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Magenta), &H1CC * display_x_k, 1, New StringFormat())
-        Form1.PictureBox1.CreateGraphics().DrawString(Format(price_120days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Cyan), &H226 * display_x_k, 1, New StringFormat())
-        Form1.PictureBox1.CreateGraphics().DrawString(Format(price_250days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Firebrick), &H280 * display_x_k, 1, New StringFormat())
+        g.DrawString(Format(price_5days(find_k), "###.##"), myfont, Brushes.White, &HBE * display_x_k, 1)
+        g.DrawString(Format(price_10days(find_k), "###.##"), myfont, Brushes.LightSkyBlue, &H118 * display_x_k, 1)
+        g.DrawString(Format(price_30days(find_k), "###.##"), myfont, Brushes.Lime, &H172 * display_x_k, 1)
+        g.DrawString(Format(price_60days(find_k), "###.##"), myfont, Brushes.Magenta, &H1CC * display_x_k, 1)
+        g.DrawString(Format(price_120days(find_k), "###.##"), myfont, Brushes.Cyan, &H226 * display_x_k, 1)
+        g.DrawString(Format(price_250days(find_k), "###.##"), myfont, Brushes.Firebrick, &H280 * display_x_k, 1)
 
-        draw_CloseInfo2(Form1.Pic_CloseInfo2.CreateGraphics())
+        Dim g2 As Graphics = Form1.Pic_CloseInfo2.CreateGraphics()
+        draw_CloseInfo2(g2)
+        g2.Dispose()
+        g.Dispose()
+        myfont.Dispose()
+        mpen.Dispose()
     End Sub
 
     ''' <summary>
@@ -828,26 +836,29 @@ continue7:
     ''' from the bar before. getDrawKlineInfo and both parts' Pic_CloseInfo2.Paint draw through it.
     ''' </summary>
     Public Sub draw_CloseInfo2(ByVal g As Graphics)
+        Dim myfont As New Font("Arial", 9)
         g.Clear(Color.White)
 
-        g.DrawString(stockdate(find_k), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 1, New StringFormat())
-        g.DrawString(Format(price(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 16 * display_y_k, New StringFormat())
-        g.DrawString(Format(price_open(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 32 * display_y_k, New StringFormat())
-        g.DrawString(Format(price_high(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 48 * display_y_k, New StringFormat())
-        g.DrawString(Format(price_low(find_k), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 64 * display_y_k, New StringFormat())
+        g.DrawString(stockdate(find_k), myfont, Brushes.Black, 1, 1)
+        g.DrawString(Format(price(find_k), "###.###"), myfont, Brushes.Black, 1, 16 * display_y_k)
+        g.DrawString(Format(price_open(find_k), "###.###"), myfont, Brushes.Black, 1, 32 * display_y_k)
+        g.DrawString(Format(price_high(find_k), "###.###"), myfont, Brushes.Black, 1, 48 * display_y_k)
+        g.DrawString(Format(price_low(find_k), "###.###"), myfont, Brushes.Black, 1, 64 * display_y_k)
 
-        g.DrawString(Format(vol2(find_k), "###") + " 手", New Font("Arial", 9), New SolidBrush(Color.Black), 1, 80 * display_y_k, New StringFormat())
-        g.DrawString(Format(vol3(find_k) / 10000, "###.#") + " 万", New Font("Arial", 9), New SolidBrush(Color.Black), 1, 96 * display_y_k, New StringFormat())
+        g.DrawString(Format(vol2(find_k), "###") + " 手", myfont, Brushes.Black, 1, 80 * display_y_k)
+        g.DrawString(Format(vol3(find_k) / 10000, "###.#") + " 万", myfont, Brushes.Black, 1, 96 * display_y_k)
 
 
-        If (price(find_k) > price(find_k + 1)) Then
+        ' The oldest loaded bar has no bar before it, so it shows no change.
+        If find_k >= iii Then
+        ElseIf (price(find_k) > price(find_k + 1)) Then
             mx(1) = (100 * (price(find_k) - price(find_k + 1)) / price(find_k + 1))
             If (mx(1) > 1.0) Then
                 ms(2) = " +" + Format(mx(1), "###.###") + "%"
             Else
                 ms(2) = "+" + Format(mx(1), "###.###") + "%"
             End If
-            g.DrawString(ms(2), New Font("Arial", 9), New SolidBrush(Color.Red), 1, 112 * display_y_k, New StringFormat())
+            g.DrawString(ms(2), myfont, Brushes.Red, 1, 112 * display_y_k)
         Else
             mx(1) = (100 * (-price(find_k) + price(find_k + 1)) / price(find_k + 1))
             If (mx(1) > 1.0) Then
@@ -855,9 +866,10 @@ continue7:
             Else
                 ms(2) = "-" + Format(mx(1), "###.###") + "%"
             End If
-            g.DrawString(ms(2), New Font("Arial", 9), New SolidBrush(Color.Green), 1, 112 * display_y_k, New StringFormat())
+            g.DrawString(ms(2), myfont, Brushes.Green, 1, 112 * display_y_k)
         End If
 
+        myfont.Dispose()
     End Sub
 
     ''' <summary>
@@ -1027,7 +1039,7 @@ continue7:
         For i = 1 To 11580
             stock(i).close = -999
         Next i
-        tcode = "sh1a0001"
+        tcode = tcode.ToLower
 
         If (System.IO.File.Exists(mypath & "\Data\old_data\" & tcode)) Then 'old_data
             Dim fs As New IO.FileStream(mypath & "\Data\old_data\" & tcode, IO.FileMode.Open, IO.FileAccess.Read)
@@ -1035,7 +1047,7 @@ continue7:
 
             Dim j1 As Long
             Dim j2 As Integer
-            j1 = Math.Round((fs.Length / 38) + 0.49999)
+            j1 = (fs.Length + 14) \ 38
             j2 = 0
             For i = 1 To j1
                 j2 += 1
@@ -1068,7 +1080,7 @@ continue7:
 
             Dim j1 As Long
             Dim j2 As Integer
-            j1 = Math.Round((fs.Length / 38) + 0.49999)
+            j1 = (fs.Length + 14) \ 38
             j2 = 0
             For i = 1 To j1
                 j2 += 1
@@ -1365,7 +1377,7 @@ continue7:
 
             Dim j1 As Long
             Dim j2 As Integer
-            j1 = Math.Round((fs.Length / 38) + 0.49999)
+            j1 = (fs.Length + 14) \ 38
             j2 = 0
             For i = 1 To j1
                 j2 += 1

@@ -366,8 +366,8 @@ Module Module5
 
                 month_vol_all = month_vol_all + vol2(i)
                 month_i_vol2(i) = month_vol_all
-                month_vol3_all = month_vol3_all + vol2(i)
-                month_i_vol3(i) = month_vol3_all + vol3(i)
+                month_vol3_all = month_vol3_all + vol3(i)
+                month_i_vol3(i) = month_vol3_all
 
                 If maxprice < price_high(i) Then maxprice = price_high(i)
                 If minprice > price_low(i) Then minprice = price_low(i)
@@ -697,12 +697,15 @@ Module Module5
             Form数据安装.ProgressBar1.Value = percent
         Next i
 
-        TestWriter_new.Close()
-        TestStream_newdata.Close()
-        TestWriter_old.Close()
-        TestStream_olddata.Close()
+        ' A file that ends at its first record opens no writer.
+        If Not TestWriter_new Is Nothing Then
+            TestWriter_new.Close()
+            TestStream_newdata.Close()
+            TestWriter_old.Close()
+            TestStream_olddata.Close()
 
-        TestWriter_new.Close()
+            TestWriter_new.Close()
+        End If
         Fs_install.Close()
         TestReader_install.Close()
 
@@ -961,13 +964,13 @@ Module Module5
         Next i
         n = 1
         k = 3
-        week_kdj_k(iii - 9) = 0     'indicator2
+        week_kdj_k(week_iii - 9) = 0     'indicator2
         For i = week_iii - 10 To 1 Step -1
             week_kdj_k(i) = (tkdjmin(i) * n + week_kdj_k(i + 1) * (k - n)) / k      'D2 = (D1 * n + D * (k - n)) / k 其中：D =D2   Kd=week_kdj_k(i)
         Next i
         n = 1
         k = 3
-        week_kdj_d(iii - 9) = 50     'indicator2
+        week_kdj_d(week_iii - 9) = 50     'indicator2
         For i = week_iii - 10 To 1 Step -1
             week_kdj_d(i) = (week_kdj_k(i) * n + week_kdj_d(i + 1) * (k - n)) / k      'D2 = (D1 * n + D * (k - n)) / k 其中：D =D2   Kd=week_kdj_k(i)
         Next i

@@ -8,7 +8,7 @@ Public Class 代码Tests
 
     ''' <summary>
     ''' A typed code, with or without its SH prefix, reloads the chart from the top under the code
-    ''' list's code and name.
+    ''' list's code and name; a code with a data file of its own shows that file's bars.
     ''' </summary>
     <Test>
     Public Sub 输入代码重新载入图表()
@@ -24,6 +24,15 @@ Public Class 代码Tests
             Assert.That(窗体.Text, Does.Contain("[sh1a0001  日K线]"))
             Assert.That(窗体.Text_InputCode.Text, Iz.Empty)
         Next
+        Dim f As String = mypath & "\Data\new_data_free\sh600001"
+        IO.File.WriteAllBytes(f, IO.File.ReadAllBytes(mypath & "\Data\new_data_free\sh1a0001").Take(1000 * 38).ToArray())
+        Try
+            输入("600001")
+            Assert.That(CDate(stockdate(1)), Iz.LessThanOrEqualTo(DateAdd("d", mid_iii + 1000, datebeg)))
+            Assert.That(窗体.Text, Does.Contain("[SH600001  日K线]"))
+        Finally
+            IO.File.Delete(f)
+        End Try
     End Sub
 
     ''' <summary>A code without a data file, or an empty Enter, leaves the chart as it is.</summary>

@@ -9,7 +9,8 @@ Public Class 安装Tests
     ''' <summary>
     ''' An install file goes through Form数据安装: days after 2005-06-30 into new_data_free, older
     ''' ones into old_data, buy and sale into metadata.txt, nothing after the closing record, and the
-    ''' marker with the newest day, after which the start-up check goes on and the chart loads.
+    ''' marker with the newest day, after which the start-up check goes on and the chart loads. A
+    ''' file with only the closing record installs no bars and leaves the bar files as they were.
     ''' </summary>
     <Test>
     Public Sub 安装文件写入数据和标记()
@@ -41,5 +42,11 @@ Public Class 安装Tests
         Assert.That(iii, Iz.EqualTo(2))
         Assert.That(price(1), Iz.EqualTo(22))
         Assert.That(price_open(2), Iz.EqualTo(10))
+
+        w = New IO.BinaryWriter(IO.File.Create(f))
+        写收盘记录(w, 0, 0, 0, 0, -1000, 0, 0, 0, 0)
+        w.Close()
+        Global.bradario.My.MyProject.Forms.Form数据安装.数据安装(f)
+        Assert.That(记录收盘("\Data\new_data_free\sh1a0001", 11000 - 5308), Iz.EqualTo(22))
     End Sub
 End Class

@@ -8,7 +8,7 @@ Public Class 查价Tests
 
     ''' <summary>
     ''' The first Left or Right puts the cursor on draw_beg; Left then goes to older bars up to
-    ''' draw_beg + view_i - picture_beg, Right back but not past draw_beg; Home and End jump.
+    ''' draw_beg + view_i - 1 - picture_beg, Right back but not past draw_beg; Home and End jump.
     ''' </summary>
     <Test>
     Public Sub 左右键与Home和End的光标边界()
@@ -28,7 +28,7 @@ Public Class 查价Tests
         Assert.That(FindpriceLine_x, Iz.EqualTo(i_x(find_k)))
         按键(Keys.Left)
         按键(Keys.Left)
-        Assert.That(find_k, Iz.EqualTo(draw_beg + view_i - picture_beg))
+        Assert.That(find_k, Iz.EqualTo(draw_beg + view_i - 1 - picture_beg))
         按键(Keys.End)
         Assert.That(find_k, Iz.EqualTo(draw_beg))
         Assert.That(FindpriceLine_x, Iz.EqualTo(x00))
@@ -36,7 +36,7 @@ Public Class 查价Tests
 
     ''' <summary>
     ''' The info box shows the change from the bar before: a + sign in red when the close rose, a -
-    ''' sign otherwise, with a leading space above +1 %.
+    ''' sign otherwise, with a leading space above +1 %. The oldest bar has none before it: no change.
     ''' </summary>
     <Test>
     Public Sub 信息框的涨跌幅()
@@ -47,5 +47,10 @@ Public Class 查价Tests
             画面(窗体.Pic_CloseInfo2).Dispose()
             Assert.That(ms(2), Iz.EqualTo(例(2)))
         Next
+        ms(2) = ""
+        find_k = iii
+        price(iii + 1) = 0
+        画面(窗体.Pic_CloseInfo2).Dispose()
+        Assert.That(ms(2), Iz.Empty)
     End Sub
 End Class

@@ -224,7 +224,7 @@ Partial Public Class Form1
                             ' Holds the cursor back from the picture_beg bars at the left edge.
                             If find_k > (draw_beg + view_i - 1 - picture_beg) Then
                                 If i_x(iii) < 1 Then
-                                    find_k = draw_beg + view_i - picture_beg
+                                    find_k = draw_beg + view_i - 1 - picture_beg
                                 End If
                             End If
 

@@ -72,6 +72,7 @@ Partial Public Class Form1
 
         e.Graphics.DrawLine(lineandx, 0, XLine.xline31_y, view_x, XLine.xline31_y)
         e.Graphics.DrawLine(lineandx, 0, XLine.xline30_y, view_x, XLine.xline30_y)
+        lineandx.Dispose()
         ' picture_b is the half-width of a candle body in pixels, and bodies are drawn 2 *
         ' picture_b wide. Example: step 10 gives a body 8 pixels wide, leaving a 2 pixel gap. Step
         ' values not listed here keep whatever picture_b already held.
@@ -226,7 +227,7 @@ Partial Public Class Form1
                 '画30日均线
                 ko2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_30days(i + jjj)
                 ko3 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_30days(i + 1 + jjj)
-                If (i + jjj + 1 + 25) < iii Then
+                If (i + jjj + 1 + 30) < iii Then
                     If ko2 > XLine.xline11_y And ko3 > XLine.xline11_y Then
                         If ko2 < line1.Top And ko3 < line1.Top Then
                             e.Graphics.DrawLine(Pens.Lime, ko1, ko2, ko1 - picture_step, ko3)
