@@ -23,6 +23,7 @@ Partial Public Class Form1
         Dim yi_old As Integer
         Dim p_i, p_ymax_i, p_ymin_i, p_ymax1_i, p_ymin1_i As Integer
         Dim k_mod_temp, TEMP_i As Double
+        Dim myfont As New Font("Arial", 9.0F)
         myPen = New Pen(Color.DimGray, 1.0F)
         ' Layout is recomputed only when the box width differs from the cached view_x by more than
         ' 0.3, or a divider line has moved while its Line1MouseDown or Line2MouseDown flag is
@@ -315,16 +316,16 @@ Partial Public Class Form1
         ' Values above 1.8 get two decimals and smaller ones three, so low price levels keep their
         ' precision.
         If price_viewmax > 1.8 Then
-            e.Graphics.DrawString(CStr(Format(price_viewmax, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline11_y, New StringFormat)
+            e.Graphics.DrawString(CStr(Format(price_viewmax, "###.##")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline11_y)
         Else
-            e.Graphics.DrawString(CStr(Format(price_viewmax, "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline11_y, New StringFormat)
+            e.Graphics.DrawString(CStr(Format(price_viewmax, "###.###")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline11_y)
         End If
         If price_viewmin > 1.8 Then
             ' The minimum label is lifted 15 * display_y_k so it sits inside the band, above
             ' line1.
-            e.Graphics.DrawString(CStr(Format(price_viewmin, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.DeepSkyBlue), 1, line1.Top - 15 * display_y_k, New StringFormat)
+            e.Graphics.DrawString(CStr(Format(price_viewmin, "###.##")), myfont, Brushes.DeepSkyBlue, 1, line1.Top - 15 * display_y_k)
         Else
-            e.Graphics.DrawString(CStr(Format(price_viewmin, "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.DeepSkyBlue), 1, line1.Top - 15 * display_y_k, New StringFormat)
+            e.Graphics.DrawString(CStr(Format(price_viewmin, "###.###")), myfont, Brushes.DeepSkyBlue, 1, line1.Top - 15 * display_y_k)
         End If
 
         ' Xline12_y is one third down from the top, so it carries the level two thirds of the way
@@ -332,28 +333,28 @@ Partial Public Class Form1
         ' sit above its gridline.
         temp_y = price_view_high * 2 / 3 + price_viewmin
         If (temp_y > 1.8) Then
-            e.Graphics.DrawString(CStr(Format(temp_y, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline12_y - 15 * display_y_k, New StringFormat)
+            e.Graphics.DrawString(CStr(Format(temp_y, "###.##")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline12_y - 15 * display_y_k)
         Else
-            e.Graphics.DrawString(CStr(Format(temp_y, "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline12_y - 15 * display_y_k, New StringFormat)
+            e.Graphics.DrawString(CStr(Format(temp_y, "###.###")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline12_y - 15 * display_y_k)
         End If
         ' Xline13_y carries the one-third level: 110 for a range of 100 to 130.
         temp_y = price_view_high / 3 + price_viewmin
         If (temp_y > 1.8) Then
-            e.Graphics.DrawString(CStr(Format(temp_y, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline13_y - 15 * display_y_k, New StringFormat)
+            e.Graphics.DrawString(CStr(Format(temp_y, "###.##")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline13_y - 15 * display_y_k)
         Else
-            e.Graphics.DrawString(CStr(Format(temp_y, "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline13_y - 15 * display_y_k, New StringFormat)
+            e.Graphics.DrawString(CStr(Format(temp_y, "###.###")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline13_y - 15 * display_y_k)
         End If
 
-        e.Graphics.DrawString("上证综指", New Font("Arial", 9.0F), New SolidBrush(Color.Red), 1, 1, New StringFormat)
+        e.Graphics.DrawString("上证综指", myfont, Brushes.Red, 1, 1)
         ' Header averages are read at bar find_k, which was raised to at least 1 above. Their x
         ' positions, 190 to 640, scale with display_x_k.
-        e.Graphics.DrawString(CStr(Format(price_5days(find_k), "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.White), 190 * display_x_k, 1, New StringFormat)
-        e.Graphics.DrawString(CStr(Format(price_10days(find_k), "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.LightSkyBlue), 280 * display_x_k, 1, New StringFormat)
-        e.Graphics.DrawString(CStr(Format(price_30days(find_k), "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Lime), 370 * display_x_k, 1, New StringFormat)
+        e.Graphics.DrawString(CStr(Format(price_5days(find_k), "###.##")), myfont, Brushes.White, 190 * display_x_k, 1)
+        e.Graphics.DrawString(CStr(Format(price_10days(find_k), "###.##")), myfont, Brushes.LightSkyBlue, 280 * display_x_k, 1)
+        e.Graphics.DrawString(CStr(Format(price_30days(find_k), "###.##")), myfont, Brushes.Lime, 370 * display_x_k, 1)
         ' Color.Magenta has the same ARGB value as Color.Fuchsia, the colour of the 60-day line.
-        e.Graphics.DrawString(CStr(Format(price_60days(find_k), "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Magenta), 460 * display_x_k, 1, New StringFormat)
-        e.Graphics.DrawString(CStr(Format(price_120days(find_k), "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Cyan), 550 * display_x_k, 1, New StringFormat)
-        e.Graphics.DrawString(CStr(Format(price_250days(find_k), "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Firebrick), 640 * display_x_k, 1, New StringFormat)
+        e.Graphics.DrawString(CStr(Format(price_60days(find_k), "###.##")), myfont, Brushes.Magenta, 460 * display_x_k, 1)
+        e.Graphics.DrawString(CStr(Format(price_120days(find_k), "###.##")), myfont, Brushes.Cyan, 550 * display_x_k, 1)
+        e.Graphics.DrawString(CStr(Format(price_250days(find_k), "###.##")), myfont, Brushes.Firebrick, 640 * display_x_k, 1)
 
         ' The cursor line runs from the top gridline to the bottom of the box, as set in the
         ' layout block.
@@ -374,7 +375,7 @@ Partial Public Class Form1
                             xline31_y = view_y - line2.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat)
+                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             TEMP_y = line2.Top
                             ' The local xline31_y holds the panel's drawable height, not the
@@ -385,7 +386,7 @@ Partial Public Class Form1
                             xline31_y = line2.Top - line1.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat)
+                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     k_tu_1 = 1.0
                     k_tu_2 = 0
@@ -439,13 +440,13 @@ Partial Public Class Form1
                             xline31_y = view_y - line2.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat)
+                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             TEMP_y = line2.Top
                             xline31_y = line2.Top - line1.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat)
+                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     k_tu_1 = 1.0
                     k_tu_2 = 0
@@ -487,12 +488,12 @@ Partial Public Class Form1
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
                         xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
-                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat)
+                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         TEMP_y = line2.Top
                         xline31_y = line2.Top - line1.Top - XLine.Xline11_y
                         ' Shown in units of 10000.
-                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat)
+                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
                 ' The scale is the largest vol2 in the visible window, and the baseline is zero.
                 x = vol2(draw_beg)
@@ -561,11 +562,11 @@ Partial Public Class Form1
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
                         xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
-                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat)
+                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         TEMP_y = line2.Top
                         xline31_y = line2.Top - line1.Top - XLine.Xline11_y
-                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat)
+                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
                 x = vol3(draw_beg)
                 For c = draw_beg To view_i + draw_beg
@@ -855,13 +856,13 @@ Partial Public Class Form1
                             xline31_y = view_y - line2.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat)
+                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             TEMP_y = line2.Top
                             xline31_y = line2.Top - line1.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat)
+                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     k_tu_1 = 1.0
                     k_tu_2 = 0
@@ -906,13 +907,13 @@ Partial Public Class Form1
                             xline31_y = view_y - line2.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat)
+                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             TEMP_y = line2.Top
                             xline31_y = line2.Top - line1.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat)
+                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     k_tu_1 = 1.0
                     k_tu_2 = 0
@@ -955,11 +956,11 @@ Partial Public Class Form1
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
                         xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
-                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat)
+                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         TEMP_y = line2.Top
                         xline31_y = line2.Top - line1.Top - XLine.Xline11_y
-                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat)
+                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
                 x = vol2(draw_beg)
                 For c = draw_beg To view_i + draw_beg
@@ -1020,11 +1021,11 @@ Partial Public Class Form1
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
                         xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
-                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat)
+                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         TEMP_y = line2.Top
                         xline31_y = line2.Top - line1.Top - XLine.Xline11_y
-                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), New Font("Arial", 9.0F), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat)
+                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
                 x = vol3(draw_beg)
                 For c = draw_beg To view_i + draw_beg
@@ -1281,19 +1282,20 @@ Partial Public Class Form1
         ' metadata_buy and metadata_sale appear under English captions. Any other index name is
         ' drawn as it stands, 3 px below its divider.
         If pic2_indexname = "metadata_buy" Then
-            e.Graphics.DrawString("UpTrend Flow", New Font("Arial", 9.0F), New SolidBrush(Color.Red), 21 * display_x_k, line1.Top + 3, New StringFormat)
+            e.Graphics.DrawString("UpTrend Flow", myfont, Brushes.Red, 21 * display_x_k, line1.Top + 3)
         ElseIf pic2_indexname = "metadata_sale" Then
-            e.Graphics.DrawString("DownTrend Flow", New Font("Arial", 9.0F), New SolidBrush(Color.Red), 21 * display_x_k, line1.Top + 3, New StringFormat)
+            e.Graphics.DrawString("DownTrend Flow", myfont, Brushes.Red, 21 * display_x_k, line1.Top + 3)
         Else
-            e.Graphics.DrawString(pic2_indexname, New Font("Arial", 9.0F), New SolidBrush(Color.Red), 21 * display_x_k, line1.Top + 3, New StringFormat)
+            e.Graphics.DrawString(pic2_indexname, myfont, Brushes.Red, 21 * display_x_k, line1.Top + 3)
         End If
         If pic3_indexname = "metadata_buy" Then
-            e.Graphics.DrawString("UpTrend Flow", New Font("Arial", 9.0F), New SolidBrush(Color.Red), 21 * display_x_k, line2.Top + 3, New StringFormat)
+            e.Graphics.DrawString("UpTrend Flow", myfont, Brushes.Red, 21 * display_x_k, line2.Top + 3)
         ElseIf pic3_indexname = "metadata_sale" Then
-            e.Graphics.DrawString("DownTrend Flow", New Font("Arial", 9.0F), New SolidBrush(Color.Red), 21 * display_x_k, line2.Top + 3, New StringFormat)
+            e.Graphics.DrawString("DownTrend Flow", myfont, Brushes.Red, 21 * display_x_k, line2.Top + 3)
         Else
-            e.Graphics.DrawString(pic3_indexname, New Font("Arial", 9.0F), New SolidBrush(Color.Red), 21 * display_x_k, line2.Top + 3, New StringFormat)
+            e.Graphics.DrawString(pic3_indexname, myfont, Brushes.Red, 21 * display_x_k, line2.Top + 3)
         End If
+        myfont.Dispose()
 
         ' The title shows the version, the code, the bar period and str标题. The code comes from
         ' stockcode when get_snamei_on is 0, and from sname(snamei) otherwise.

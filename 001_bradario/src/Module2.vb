@@ -878,11 +878,13 @@ continue7:
     Public Sub draw_CloseInfo1(ByVal g As Graphics)
         Dim i As Integer
         Dim caption() As String = {"日期", "收盘", "开盘", "最高", "最低", "成交量", "成交额", "涨跌幅"}
+        Dim myfont As New Font("Arial", 9)
 
         g.Clear(Color.White)
         For i = 0 To 7
-            g.DrawString(caption(i), New Font("Arial", 9), New SolidBrush(Color.Black), 1, 1 + 16 * i * display_y_k, New StringFormat())
+            g.DrawString(caption(i), myfont, Brushes.Black, 1, 1 + 16 * i * display_y_k)
         Next i
+        myfont.Dispose()
     End Sub
 
     ''' <summary>

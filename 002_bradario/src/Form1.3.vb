@@ -4,6 +4,7 @@ Partial Public Class Form1
 	Inherits System.Windows.Forms.Form
 
     Private Sub PictureBox1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox1.Paint
+        Dim myfont As New Font("Arial", 9)
         Dim lineandx As New Pen(Color.DimGray, 1) : Dim vol_center As Double, vol_display_k As Double : Dim line2_height As Double
         Dim jishuxian_k As Double
         Dim close_high As Double, close_low As Double, vol_high As Double : Dim vol_low As Double, vol_df As Double, vaule As Double
@@ -270,38 +271,38 @@ Partial Public Class Form1
         ' integer part still prints in full and a leading zero is dropped. Example: 3000.456 gives
         ' "3000.46" and 0.5 gives ".5".
         If price_viewmax > 1.8 Then
-            e.Graphics.DrawString(Format(price_viewmax, "###.##"), New Font("Arial", 9), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline11_y, New StringFormat())
+            e.Graphics.DrawString(Format(price_viewmax, "###.##"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline11_y)
         Else
-            e.Graphics.DrawString(Format(price_viewmax, "###.###"), New Font("Arial", 9), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline11_y, New StringFormat())
+            e.Graphics.DrawString(Format(price_viewmax, "###.###"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline11_y)
         End If
         If price_viewmin > 1.8 Then
-            e.Graphics.DrawString(Format(price_viewmin, "###.##"), New Font("Arial", 9), New SolidBrush(Color.DeepSkyBlue), 1, line1.Top - (15 * display_y_k), New StringFormat())
+            e.Graphics.DrawString(Format(price_viewmin, "###.##"), myfont, Brushes.DeepSkyBlue, 1, line1.Top - (15 * display_y_k))
         Else
-            e.Graphics.DrawString(Format(price_viewmin, "###.###"), New Font("Arial", 9), New SolidBrush(Color.DeepSkyBlue), 1, line1.Top - (15 * display_y_k), New StringFormat())
+            e.Graphics.DrawString(Format(price_viewmin, "###.###"), myfont, Brushes.DeepSkyBlue, 1, line1.Top - (15 * display_y_k))
         End If
         ' These labels match the gridlines. Xline12_y is one third down the panel, so its value is
         ' min + 2/3 of the range, and Xline13_y shows min + 1/3. Example: range 3000 to 3300 gives
         ' 3200 and 3100.
         vol_center = ((price_view_high * 2) / 3) + price_viewmin
         If vol_center > 1.8 Then
-            e.Graphics.DrawString(Format(vol_center, "###.##"), New Font("Arial", 9), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline12_y - (15 * display_y_k), New StringFormat())
+            e.Graphics.DrawString(Format(vol_center, "###.##"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline12_y - (15 * display_y_k))
         Else
-            e.Graphics.DrawString(Format(vol_center, "###.###"), New Font("Arial", 9), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline12_y - (15 * display_y_k), New StringFormat())
+            e.Graphics.DrawString(Format(vol_center, "###.###"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline12_y - (15 * display_y_k))
         End If
         vol_center = (price_view_high / 3) + price_viewmin
         If vol_center > 1.8 Then
-            e.Graphics.DrawString(Format(vol_center, "###.##"), New Font("Arial", 9), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline13_y - (15 * display_y_k), New StringFormat())
+            e.Graphics.DrawString(Format(vol_center, "###.##"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline13_y - (15 * display_y_k))
         Else
-            e.Graphics.DrawString(Format(vol_center, "###.###"), New Font("Arial", 9), New SolidBrush(Color.DeepSkyBlue), 1, XLine.Xline13_y - (15 * display_y_k), New StringFormat())
+            e.Graphics.DrawString(Format(vol_center, "###.###"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline13_y - (15 * display_y_k))
         End If
-        e.Graphics.DrawString("上证综指", New Font("Arial", 9), New SolidBrush(Color.Red), 1, 1, New StringFormat())
+        e.Graphics.DrawString("上证综指", myfont, Brushes.Red, 1, 1)
         '显示均价
-        e.Graphics.DrawString(Format(price_5days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.White), 190 * display_x_k, 1, New StringFormat())
-        e.Graphics.DrawString(Format(price_10days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.LightSkyBlue), 280 * display_x_k, 1, New StringFormat())
-        e.Graphics.DrawString(Format(price_30days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Lime), 370 * display_x_k, 1, New StringFormat())
-        e.Graphics.DrawString(Format(price_60days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Magenta), 460 * display_x_k, 1, New StringFormat())
-        e.Graphics.DrawString(Format(price_120days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Cyan), 550 * display_x_k, 1, New StringFormat())
-        e.Graphics.DrawString(Format(price_250days(find_k), "###.##"), New Font("Arial", 9), New SolidBrush(Color.Firebrick), 640 * display_x_k, 1, New StringFormat())
+        e.Graphics.DrawString(Format(price_5days(find_k), "###.##"), myfont, Brushes.White, 190 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_10days(find_k), "###.##"), myfont, Brushes.LightSkyBlue, 280 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_30days(find_k), "###.##"), myfont, Brushes.Lime, 370 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_60days(find_k), "###.##"), myfont, Brushes.Magenta, 460 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_120days(find_k), "###.##"), myfont, Brushes.Cyan, 550 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_250days(find_k), "###.##"), myfont, Brushes.Firebrick, 640 * display_x_k, 1)
         If FindPriceState = True Then
             ' The cursor line runs from the top gridline to the bottom of the box, through all
             ' three panels (FindpriceLine_y1 and y2 are set during layout).
@@ -327,7 +328,7 @@ Partial Public Class Form1
                             ' dated the 11th gives d1 = 10, so non-trading days simply leave
                             ' unused slots.
                             d1 = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(Format(metadata_buy(d1), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat())
+                            e.Graphics.DrawString(Format(metadata_buy(d1), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             line2_height = line2.Top
                             ' The baseline is the bottom of the middle panel, and the usable
@@ -338,7 +339,7 @@ Partial Public Class Form1
                             jishuxian_k = (line2.Top - line1.Top) - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             d1 = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(Format(metadata_buy(d1), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat())
+                            e.Graphics.DrawString(Format(metadata_buy(d1), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     vaule = 1
                     vol_low = 0
@@ -377,13 +378,13 @@ Partial Public Class Form1
                             jishuxian_k = (view_y - line2.Top) - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             d1 = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(Format(metadata_sale(d1), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat())
+                            e.Graphics.DrawString(Format(metadata_sale(d1), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             line2_height = line2.Top
                             jishuxian_k = (line2.Top - line1.Top) - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             d1 = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(Format(metadata_sale(d1), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat())
+                            e.Graphics.DrawString(Format(metadata_sale(d1), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     vaule = 1
                     vol_low = 0
@@ -419,11 +420,11 @@ Partial Public Class Form1
                         jishuxian_k = (view_y - line2.Top) - XLine.Xline11_y - vol_df
                         ' The volume readout is divided by 10000 before printing. Example: 2345678
                         ' prints as "234.57".
-                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat())
+                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         line2_height = line2.Top
                         jishuxian_k = (line2.Top - line1.Top) - XLine.Xline11_y
-                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat())
+                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
 
                 ' The volume scale runs from zero up to the largest volume among the visible bars,
@@ -488,11 +489,11 @@ Partial Public Class Form1
                         vol_df = 5 * display_y_k
                         line2_height = view_y - vol_df
                         jishuxian_k = (view_y - line2.Top) - XLine.Xline11_y - vol_df
-                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat())
+                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         line2_height = line2.Top
                         jishuxian_k = (line2.Top - line1.Top) - XLine.Xline11_y
-                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat())
+                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
 
                 close_high = vol3(draw_beg)
@@ -766,13 +767,13 @@ Partial Public Class Form1
                             jishuxian_k = (view_y - line2.Top) - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             d1 = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(Format(metadata_buy(d1), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat())
+                            e.Graphics.DrawString(Format(metadata_buy(d1), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             line2_height = line2.Top
                             jishuxian_k = (line2.Top - line1.Top) - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             d1 = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(Format(metadata_buy(d1), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat())
+                            e.Graphics.DrawString(Format(metadata_buy(d1), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     vaule = 1
                     vol_low = 0
@@ -808,13 +809,13 @@ Partial Public Class Form1
                             jishuxian_k = (view_y - line2.Top) - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             d1 = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(Format(metadata_sale(d1), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat())
+                            e.Graphics.DrawString(Format(metadata_sale(d1), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             line2_height = line2.Top
                             jishuxian_k = (line2.Top - line1.Top) - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             d1 = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(Format(metadata_sale(d1), "###.###"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat())
+                            e.Graphics.DrawString(Format(metadata_sale(d1), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     vaule = 1
                     vol_low = 0
@@ -851,11 +852,11 @@ Partial Public Class Form1
                         vol_df = 5 * display_y_k
                         line2_height = view_y - vol_df
                         jishuxian_k = (view_y - line2.Top) - XLine.Xline11_y - vol_df
-                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat())
+                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         line2_height = line2.Top
                         jishuxian_k = (line2.Top - line1.Top) - XLine.Xline11_y
-                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat())
+                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
 
                 close_high = vol2(draw_beg)
@@ -910,11 +911,11 @@ Partial Public Class Form1
                         vol_df = 5 * display_y_k
                         line2_height = view_y - vol_df
                         jishuxian_k = (view_y - line2.Top) - XLine.Xline11_y - vol_df
-                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line2.Top + (2 * display_y_k), New StringFormat())
+                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         line2_height = line2.Top
                         jishuxian_k = (line2.Top - line1.Top) - XLine.Xline11_y
-                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), New Font("Arial", 9), New SolidBrush(Color.Yellow), 120 + (100 * display_x_k), line1.Top + (2 * display_y_k), New StringFormat())
+                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
 
                 close_high = vol3(draw_beg)
@@ -1157,20 +1158,21 @@ Partial Public Class Form1
         ' The trend-flow indicators get English captions. Any other indicator name is printed as
         ' is, 21 * display_x_k in from the left, just below its divider.
         If pic2_indexname = "metadata_buy" Then
-            e.Graphics.DrawString("UpTrend Flow", New Font("Arial", 9), New SolidBrush(Color.Red), 21 * display_x_k, line1.Top + 3, New StringFormat())
+            e.Graphics.DrawString("UpTrend Flow", myfont, Brushes.Red, 21 * display_x_k, line1.Top + 3)
         ElseIf pic2_indexname = "metadata_sale" Then
-            e.Graphics.DrawString("DownTrend Flow", New Font("Arial", 9), New SolidBrush(Color.Red), 21 * display_x_k, line1.Top + 3, New StringFormat())
+            e.Graphics.DrawString("DownTrend Flow", myfont, Brushes.Red, 21 * display_x_k, line1.Top + 3)
         Else
-            e.Graphics.DrawString(pic2_indexname, New Font("Arial", 9), New SolidBrush(Color.Red), 21 * display_x_k, line1.Top + 3, New StringFormat())
+            e.Graphics.DrawString(pic2_indexname, myfont, Brushes.Red, 21 * display_x_k, line1.Top + 3)
         End If
 
         If pic3_indexname = "metadata_buy" Then
-            e.Graphics.DrawString("UpTrend Flow", New Font("Arial", 9), New SolidBrush(Color.Red), 21 * display_x_k, line2.Top + 3, New StringFormat())
+            e.Graphics.DrawString("UpTrend Flow", myfont, Brushes.Red, 21 * display_x_k, line2.Top + 3)
         ElseIf pic3_indexname = "metadata_sale" Then
-            e.Graphics.DrawString("DownTrend Flow", New Font("Arial", 9), New SolidBrush(Color.Red), 21 * display_x_k, line2.Top + 3, New StringFormat())
+            e.Graphics.DrawString("DownTrend Flow", myfont, Brushes.Red, 21 * display_x_k, line2.Top + 3)
         Else
-            e.Graphics.DrawString(pic3_indexname, New Font("Arial", 9), New SolidBrush(Color.Red), 21 * display_x_k, line2.Top + 3, New StringFormat())
+            e.Graphics.DrawString(pic3_indexname, myfont, Brushes.Red, 21 * display_x_k, line2.Top + 3)
         End If
+        myfont.Dispose()
 
         ' When get_snamei_on is 0 the title shows stockcode. Otherwise it shows the code of
         ' sname(snamei). Both include zq_开关 and str标题.
