@@ -816,12 +816,12 @@ continue7:
             g.DrawString(sname(snamei).name, myfont, Brushes.Red, 1, 1)
         End If
         '5、10、30、60、120、250
-        g.DrawString(Format(price_5days(find_k), "###.##"), myfont, Brushes.White, &HBE * display_x_k, 1)
-        g.DrawString(Format(price_10days(find_k), "###.##"), myfont, Brushes.LightSkyBlue, &H118 * display_x_k, 1)
-        g.DrawString(Format(price_30days(find_k), "###.##"), myfont, Brushes.Lime, &H172 * display_x_k, 1)
-        g.DrawString(Format(price_60days(find_k), "###.##"), myfont, Brushes.Magenta, &H1CC * display_x_k, 1)
-        g.DrawString(Format(price_120days(find_k), "###.##"), myfont, Brushes.Cyan, &H226 * display_x_k, 1)
-        g.DrawString(Format(price_250days(find_k), "###.##"), myfont, Brushes.Firebrick, &H280 * display_x_k, 1)
+        g.DrawString(Format(price_5days(find_k), "###.##"), myfont, Brushes.White, 190 * display_x_k, 1)
+        g.DrawString(Format(price_10days(find_k), "###.##"), myfont, Brushes.LightSkyBlue, 280 * display_x_k, 1)
+        g.DrawString(Format(price_30days(find_k), "###.##"), myfont, Brushes.Lime, 370 * display_x_k, 1)
+        g.DrawString(Format(price_60days(find_k), "###.##"), myfont, Brushes.Magenta, 460 * display_x_k, 1)
+        g.DrawString(Format(price_120days(find_k), "###.##"), myfont, Brushes.Cyan, 550 * display_x_k, 1)
+        g.DrawString(Format(price_250days(find_k), "###.##"), myfont, Brushes.Firebrick, 640 * display_x_k, 1)
 
         Dim g2 As Graphics = Form1.Pic_CloseInfo2.CreateGraphics()
         draw_CloseInfo2(g2)
@@ -1306,12 +1306,12 @@ continue7:
 
                     Select Case pic2_indexname
                         Case "买卖K线"
-                            Get_买卖K线()
+                            get_买卖K线()
                     End Select
 
                     Select Case pic3_indexname
                         Case "买卖K线"
-                            Get_买卖K线()
+                            get_买卖K线()
                     End Select
 
                 End If
@@ -1602,12 +1602,12 @@ continue7:
 
                     Select Case pic2_indexname
                         Case "买卖K线"
-                            Get_买卖K线()
+                            get_买卖K线()
                     End Select
 
                     Select Case pic3_indexname
                         Case "买卖K线"
-                            Get_买卖K线()
+                            get_买卖K线()
                     End Select
 
                 End If
