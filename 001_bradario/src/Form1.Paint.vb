@@ -17,7 +17,7 @@ Partial Public Class Form1
         Dim myPen As Pen
         Dim x As Double
         Dim b, c, i, k, n As Integer
-        Dim TEMP_y, xline31_y As Double
+        Dim TEMP_y, jishuxian_k As Double
         Dim y11, k_tu_1, k_tu_2 As Double
         Dim yi As Double
         Dim yi_old As Integer
@@ -149,18 +149,18 @@ Partial Public Class Form1
         ' The visible high and low are seeded from bar draw_beg, then scanned over draw_beg to
         ' draw_beg + view_i.
         x = price_high(draw_beg)
-        temp_i = price_low(draw_beg)
+        TEMP_i = price_low(draw_beg)
 
         For c = draw_beg To view_i + draw_beg
             If price_high(c) > x Then
                 x = price_high(c)
             End If
-            If price_low(c) < temp_i Then
-                temp_i = price_low(c)
+            If price_low(c) < TEMP_i Then
+                TEMP_i = price_low(c)
             End If
         Next
         price_viewmax = x
-        price_viewmin = temp_i
+        price_viewmin = TEMP_i
         ' A span of at least 0.0005 keeps the scale division below from dividing by zero when
         ' every visible high equals every low.
         If (price_viewmax - price_viewmin) < 0.0005 Then
@@ -316,45 +316,45 @@ Partial Public Class Form1
         ' Values above 1.8 get two decimals and smaller ones three, so low price levels keep their
         ' precision.
         If price_viewmax > 1.8 Then
-            e.Graphics.DrawString(CStr(Format(price_viewmax, "###.##")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline11_y)
+            e.Graphics.DrawString(Format(price_viewmax, "###.##"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline11_y)
         Else
-            e.Graphics.DrawString(CStr(Format(price_viewmax, "###.###")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline11_y)
+            e.Graphics.DrawString(Format(price_viewmax, "###.###"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline11_y)
         End If
         If price_viewmin > 1.8 Then
             ' The minimum label is lifted 15 * display_y_k so it sits inside the band, above
             ' line1.
-            e.Graphics.DrawString(CStr(Format(price_viewmin, "###.##")), myfont, Brushes.DeepSkyBlue, 1, line1.Top - 15 * display_y_k)
+            e.Graphics.DrawString(Format(price_viewmin, "###.##"), myfont, Brushes.DeepSkyBlue, 1, line1.Top - 15 * display_y_k)
         Else
-            e.Graphics.DrawString(CStr(Format(price_viewmin, "###.###")), myfont, Brushes.DeepSkyBlue, 1, line1.Top - 15 * display_y_k)
+            e.Graphics.DrawString(Format(price_viewmin, "###.###"), myfont, Brushes.DeepSkyBlue, 1, line1.Top - 15 * display_y_k)
         End If
 
         ' Xline12_y is one third down from the top, so it carries the level two thirds of the way
         ' up the range. A range of 100 to 130 gives 120. Each label is lifted 15 * display_y_k to
         ' sit above its gridline.
-        temp_y = price_view_high * 2 / 3 + price_viewmin
-        If (temp_y > 1.8) Then
-            e.Graphics.DrawString(CStr(Format(temp_y, "###.##")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline12_y - 15 * display_y_k)
+        TEMP_y = price_view_high * 2 / 3 + price_viewmin
+        If (TEMP_y > 1.8) Then
+            e.Graphics.DrawString(Format(TEMP_y, "###.##"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline12_y - 15 * display_y_k)
         Else
-            e.Graphics.DrawString(CStr(Format(temp_y, "###.###")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline12_y - 15 * display_y_k)
+            e.Graphics.DrawString(Format(TEMP_y, "###.###"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline12_y - 15 * display_y_k)
         End If
         ' Xline13_y carries the one-third level: 110 for a range of 100 to 130.
-        temp_y = price_view_high / 3 + price_viewmin
-        If (temp_y > 1.8) Then
-            e.Graphics.DrawString(CStr(Format(temp_y, "###.##")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline13_y - 15 * display_y_k)
+        TEMP_y = price_view_high / 3 + price_viewmin
+        If (TEMP_y > 1.8) Then
+            e.Graphics.DrawString(Format(TEMP_y, "###.##"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline13_y - 15 * display_y_k)
         Else
-            e.Graphics.DrawString(CStr(Format(temp_y, "###.###")), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline13_y - 15 * display_y_k)
+            e.Graphics.DrawString(Format(TEMP_y, "###.###"), myfont, Brushes.DeepSkyBlue, 1, XLine.Xline13_y - 15 * display_y_k)
         End If
 
         e.Graphics.DrawString("上证综指", myfont, Brushes.Red, 1, 1)
         ' Header averages are read at bar find_k, which was raised to at least 1 above. Their x
         ' positions, 190 to 640, scale with display_x_k.
-        e.Graphics.DrawString(CStr(Format(price_5days(find_k), "###.##")), myfont, Brushes.White, 190 * display_x_k, 1)
-        e.Graphics.DrawString(CStr(Format(price_10days(find_k), "###.##")), myfont, Brushes.LightSkyBlue, 280 * display_x_k, 1)
-        e.Graphics.DrawString(CStr(Format(price_30days(find_k), "###.##")), myfont, Brushes.Lime, 370 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_5days(find_k), "###.##"), myfont, Brushes.White, 190 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_10days(find_k), "###.##"), myfont, Brushes.LightSkyBlue, 280 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_30days(find_k), "###.##"), myfont, Brushes.Lime, 370 * display_x_k, 1)
         ' Color.Magenta has the same ARGB value as Color.Fuchsia, the colour of the 60-day line.
-        e.Graphics.DrawString(CStr(Format(price_60days(find_k), "###.##")), myfont, Brushes.Magenta, 460 * display_x_k, 1)
-        e.Graphics.DrawString(CStr(Format(price_120days(find_k), "###.##")), myfont, Brushes.Cyan, 550 * display_x_k, 1)
-        e.Graphics.DrawString(CStr(Format(price_250days(find_k), "###.##")), myfont, Brushes.Firebrick, 640 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_60days(find_k), "###.##"), myfont, Brushes.Magenta, 460 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_120days(find_k), "###.##"), myfont, Brushes.Cyan, 550 * display_x_k, 1)
+        e.Graphics.DrawString(Format(price_250days(find_k), "###.##"), myfont, Brushes.Firebrick, 640 * display_x_k, 1)
 
         ' The cursor line runs from the top gridline to the bottom of the box, as set in the
         ' layout block.
@@ -372,21 +372,21 @@ Partial Public Class Form1
                     Select Case 2
                         Case 3
                             TEMP_y = view_y
-                            xline31_y = view_y - line2.Top - XLine.Xline11_y
+                            jishuxian_k = view_y - line2.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
+                            e.Graphics.DrawString(Format(metadata_buy(k), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             TEMP_y = line2.Top
-                            ' The local xline31_y holds the panel's drawable height, not the
-                            ' XLine.xline31_y gridline. Middle panel: the baseline is line2.Top,
+                            ' jishuxian_k holds the panel's drawable height, the scale of its
+                            ' indicator line. Middle panel: the baseline is line2.Top,
                             ' and the height is the gap to line1 less the 17 * display_y_k header.
                             ' With line1.Top 317, line2.Top 467 and display_y_k 1, the height is
                             ' 133 and the top is 334, which equals xline21_y.
-                            xline31_y = line2.Top - line1.Top - XLine.Xline11_y
+                            jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
+                            e.Graphics.DrawString(Format(metadata_buy(k), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     k_tu_1 = 1.0
                     k_tu_2 = 0
@@ -404,10 +404,10 @@ Partial Public Class Form1
                             ' Values are plotted as fractions of the panel height, with 0 on the
                             ' baseline and 1.0 at the panel top. There is no rescaling to the
                             ' visible range.
-                            p_ymin_i = TEMP_y - xline31_y * metadata_buy(n)
+                            p_ymin_i = TEMP_y - jishuxian_k * metadata_buy(n)
                             datebeg_x = stockdate(b + 1 + c)
                             n = datebeg_x.ToOADate - datebeg.ToOADate
-                            p_ymin1_i = TEMP_y - xline31_y * metadata_buy(n)
+                            p_ymin1_i = TEMP_y - jishuxian_k * metadata_buy(n)
                             ' A segment needs index b + c + 11 below iii, and it also reads the
                             ' date of bar b + c + 1.
                             If ((b + c + 1 + 10) < iii) Then
@@ -421,13 +421,13 @@ Partial Public Class Form1
                     Next c
                     ' Fixed reference levels at 95 %, 80 %, 65 % and 60 % of the panel height,
                     ' drawn across the full width.
-                    mi(1) = TEMP_y - xline31_y * 0.95
+                    mi(1) = TEMP_y - jishuxian_k * 0.95
                     e.Graphics.DrawLine(Pens.Red, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.8
+                    mi(1) = TEMP_y - jishuxian_k * 0.8
                     e.Graphics.DrawLine(Pens.Green, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.65
+                    mi(1) = TEMP_y - jishuxian_k * 0.65
                     e.Graphics.DrawLine(Pens.Silver, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.6
+                    mi(1) = TEMP_y - jishuxian_k * 0.6
                     e.Graphics.DrawLine(Pens.LightBlue, 0, mi(1), view_x, mi(1))
                 Else
                 End If
@@ -437,16 +437,16 @@ Partial Public Class Form1
                     Select Case 2
                         Case 3
                             TEMP_y = view_y
-                            xline31_y = view_y - line2.Top - XLine.Xline11_y
+                            jishuxian_k = view_y - line2.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
+                            e.Graphics.DrawString(Format(metadata_sale(k), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             TEMP_y = line2.Top
-                            xline31_y = line2.Top - line1.Top - XLine.Xline11_y
+                            jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
+                            e.Graphics.DrawString(Format(metadata_sale(k), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     k_tu_1 = 1.0
                     k_tu_2 = 0
@@ -456,10 +456,10 @@ Partial Public Class Form1
                             p_i = x00 - (c * picture_step)
                             datebeg_x = stockdate(b + c)
                             n = datebeg_x.ToOADate - datebeg.ToOADate
-                            p_ymin_i = TEMP_y - xline31_y * metadata_sale(n)
+                            p_ymin_i = TEMP_y - jishuxian_k * metadata_sale(n)
                             datebeg_x = stockdate(b + 1 + c)
                             n = datebeg_x.ToOADate - datebeg.ToOADate
-                            p_ymin1_i = TEMP_y - xline31_y * metadata_sale(n)
+                            p_ymin1_i = TEMP_y - jishuxian_k * metadata_sale(n)
                             If ((b + c + 1 + 10) < iii) Then
                                 mi(1) = p_i
                                 mi(2) = p_ymin_i
@@ -471,13 +471,13 @@ Partial Public Class Form1
                     Next c
                     ' The top reference level for the down-trend curve is 90 %, not the 95 % used
                     ' for the up-trend curve.
-                    mi(1) = TEMP_y - xline31_y * 0.9
+                    mi(1) = TEMP_y - jishuxian_k * 0.9
                     e.Graphics.DrawLine(Pens.Red, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.8
+                    mi(1) = TEMP_y - jishuxian_k * 0.8
                     e.Graphics.DrawLine(Pens.Green, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.65
+                    mi(1) = TEMP_y - jishuxian_k * 0.65
                     e.Graphics.DrawLine(Pens.Silver, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.6
+                    mi(1) = TEMP_y - jishuxian_k * 0.6
                     e.Graphics.DrawLine(Pens.LightBlue, 0, mi(1), view_x, mi(1))
                 Else
                 End If
@@ -487,13 +487,13 @@ Partial Public Class Form1
                     Case 3
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
-                        xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
-                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
+                        jishuxian_k = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
+                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         TEMP_y = line2.Top
-                        xline31_y = line2.Top - line1.Top - XLine.Xline11_y
+                        jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y
                         ' Shown in units of 10000.
-                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
+                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
                 ' The scale is the largest vol2 in the visible window, and the baseline is zero.
                 x = vol2(draw_beg)
@@ -513,7 +513,7 @@ Partial Public Class Form1
                 If (yi > 0.01) Then
                     ' Pixels per unit. Example: a height of 133 and a maximum of 2,660,000 give
                     ' 0.00005, so a value of 1,330,000 rises 66.5 px.
-                    y11 = xline31_y / yi
+                    y11 = jishuxian_k / yi
 
                     b = draw_beg
                     yi_old = TEMP_y
@@ -561,12 +561,12 @@ Partial Public Class Form1
                     Case 3
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
-                        xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
-                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
+                        jishuxian_k = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
+                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         TEMP_y = line2.Top
-                        xline31_y = line2.Top - line1.Top - XLine.Xline11_y
-                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
+                        jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y
+                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
                 x = vol3(draw_beg)
                 For c = draw_beg To view_i + draw_beg
@@ -581,7 +581,7 @@ Partial Public Class Form1
 
                 yi = k_tu_1 - k_tu_2
                 If (yi > 0.01) Then
-                    y11 = xline31_y / yi
+                    y11 = jishuxian_k / yi
 
                     b = draw_beg
                     yi_old = TEMP_y
@@ -625,7 +625,7 @@ Partial Public Class Form1
                     Case 3
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
-                        xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
+                        jishuxian_k = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
                         b = draw_beg
                         For c = 0 To view_i
                             If (b + c) <= iii Then
@@ -725,7 +725,7 @@ Partial Public Class Form1
                     Case 2
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = line2.Top - k_mod_temp
-                        xline31_y = line2.Top - line1.Top - XLine.Xline11_y - k_mod_temp
+                        jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y - k_mod_temp
                         b = draw_beg
                         For c = 0 To view_i
                             If (b + c) <= iii Then
@@ -853,16 +853,16 @@ Partial Public Class Form1
                         ' and view_y 617.
                         Case 3
                             TEMP_y = view_y
-                            xline31_y = view_y - line2.Top - XLine.Xline11_y
+                            jishuxian_k = view_y - line2.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
+                            e.Graphics.DrawString(Format(metadata_buy(k), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             TEMP_y = line2.Top
-                            xline31_y = line2.Top - line1.Top - XLine.Xline11_y
+                            jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_buy(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
+                            e.Graphics.DrawString(Format(metadata_buy(k), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     k_tu_1 = 1.0
                     k_tu_2 = 0
@@ -874,10 +874,10 @@ Partial Public Class Form1
                             ' Day offset from datebeg, as in panel 2; it does not follow the bar
                             ' index.
                             n = datebeg_x.ToOADate - datebeg.ToOADate
-                            p_ymin_i = TEMP_y - xline31_y * metadata_buy(n)
+                            p_ymin_i = TEMP_y - jishuxian_k * metadata_buy(n)
                             datebeg_x = stockdate(b + 1 + c)
                             n = datebeg_x.ToOADate - datebeg.ToOADate
-                            p_ymin1_i = TEMP_y - xline31_y * metadata_buy(n)
+                            p_ymin1_i = TEMP_y - jishuxian_k * metadata_buy(n)
                             If ((b + c + 1 + 10) < iii) Then
                                 mi(1) = p_i
                                 mi(2) = p_ymin_i
@@ -888,13 +888,13 @@ Partial Public Class Form1
                         End If
                     Next c
                     ' Same reference levels as in panel 2, scaled to this panel's height.
-                    mi(1) = TEMP_y - xline31_y * 0.95
+                    mi(1) = TEMP_y - jishuxian_k * 0.95
                     e.Graphics.DrawLine(Pens.Red, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.8
+                    mi(1) = TEMP_y - jishuxian_k * 0.8
                     e.Graphics.DrawLine(Pens.Green, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.65
+                    mi(1) = TEMP_y - jishuxian_k * 0.65
                     e.Graphics.DrawLine(Pens.Silver, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.6
+                    mi(1) = TEMP_y - jishuxian_k * 0.6
                     e.Graphics.DrawLine(Pens.LightBlue, 0, mi(1), view_x, mi(1))
                 Else
                 End If
@@ -904,16 +904,16 @@ Partial Public Class Form1
                     Select Case 3
                         Case 3
                             TEMP_y = view_y
-                            xline31_y = view_y - line2.Top - XLine.Xline11_y
+                            jishuxian_k = view_y - line2.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
+                            e.Graphics.DrawString(Format(metadata_sale(k), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                         Case 2
                             TEMP_y = line2.Top
-                            xline31_y = line2.Top - line1.Top - XLine.Xline11_y
+                            jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y
                             datebeg_x = stockdate(find_k)
                             k = datebeg_x.ToOADate - datebeg.ToOADate
-                            e.Graphics.DrawString(CStr(Format(metadata_sale(k), "###.###")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
+                            e.Graphics.DrawString(Format(metadata_sale(k), "###.###"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                     End Select
                     k_tu_1 = 1.0
                     k_tu_2 = 0
@@ -923,10 +923,10 @@ Partial Public Class Form1
                             p_i = x00 - (c * picture_step)
                             datebeg_x = stockdate(b + c)
                             n = datebeg_x.ToOADate - datebeg.ToOADate
-                            p_ymin_i = TEMP_y - xline31_y * metadata_sale(n)
+                            p_ymin_i = TEMP_y - jishuxian_k * metadata_sale(n)
                             datebeg_x = stockdate(b + 1 + c)
                             n = datebeg_x.ToOADate - datebeg.ToOADate
-                            p_ymin1_i = TEMP_y - xline31_y * metadata_sale(n)
+                            p_ymin1_i = TEMP_y - jishuxian_k * metadata_sale(n)
                             If ((b + c + 1 + 10) < iii) Then
                                 mi(1) = p_i
                                 mi(2) = p_ymin_i
@@ -937,13 +937,13 @@ Partial Public Class Form1
                         End If
                     Next c
                     ' The top reference level for the down-trend curve is 90 % here as well.
-                    mi(1) = TEMP_y - xline31_y * 0.9
+                    mi(1) = TEMP_y - jishuxian_k * 0.9
                     e.Graphics.DrawLine(Pens.Red, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.8
+                    mi(1) = TEMP_y - jishuxian_k * 0.8
                     e.Graphics.DrawLine(Pens.Green, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.65
+                    mi(1) = TEMP_y - jishuxian_k * 0.65
                     e.Graphics.DrawLine(Pens.Silver, 0, mi(1), view_x, mi(1))
-                    mi(1) = TEMP_y - xline31_y * 0.6
+                    mi(1) = TEMP_y - jishuxian_k * 0.6
                     e.Graphics.DrawLine(Pens.LightBlue, 0, mi(1), view_x, mi(1))
                 Else
                 End If
@@ -955,12 +955,12 @@ Partial Public Class Form1
                     Case 3
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
-                        xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
-                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
+                        jishuxian_k = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
+                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         TEMP_y = line2.Top
-                        xline31_y = line2.Top - line1.Top - XLine.Xline11_y
-                        e.Graphics.DrawString(CStr(Format(vol2(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
+                        jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y
+                        e.Graphics.DrawString(Format(vol2(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
                 x = vol2(draw_beg)
                 For c = draw_beg To view_i + draw_beg
@@ -976,7 +976,7 @@ Partial Public Class Form1
                 yi = k_tu_1 - k_tu_2
                 ' Same zero-maximum guard as in panel 2.
                 If (yi > 0.01) Then
-                    y11 = xline31_y / yi
+                    y11 = jishuxian_k / yi
 
                     b = draw_beg
                     yi_old = TEMP_y
@@ -1020,12 +1020,12 @@ Partial Public Class Form1
                     Case 3
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
-                        xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
-                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
+                        jishuxian_k = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
+                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line2.Top + (2 * display_y_k))
                     Case 2
                         TEMP_y = line2.Top
-                        xline31_y = line2.Top - line1.Top - XLine.Xline11_y
-                        e.Graphics.DrawString(CStr(Format(vol3(find_k) / 10000, "###.##")), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
+                        jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y
+                        e.Graphics.DrawString(Format(vol3(find_k) / 10000, "###.##"), myfont, Brushes.Yellow, 120 + (100 * display_x_k), line1.Top + (2 * display_y_k))
                 End Select
                 x = vol3(draw_beg)
                 For c = draw_beg To view_i + draw_beg
@@ -1040,7 +1040,7 @@ Partial Public Class Form1
 
                 yi = k_tu_1 - k_tu_2
                 If (yi > 0.01) Then
-                    y11 = xline31_y / yi
+                    y11 = jishuxian_k / yi
 
                     b = draw_beg
                     yi_old = TEMP_y
@@ -1087,7 +1087,7 @@ Partial Public Class Form1
                     Case 3
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = view_y - k_mod_temp
-                        xline31_y = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
+                        jishuxian_k = view_y - line2.Top - XLine.Xline11_y - k_mod_temp
                         b = draw_beg
                         For c = 0 To view_i
                             If (b + c) <= iii Then
@@ -1182,7 +1182,7 @@ Partial Public Class Form1
                     Case 2
                         k_mod_temp = 5 * display_y_k
                         TEMP_y = line2.Top - k_mod_temp
-                        xline31_y = line2.Top - line1.Top - XLine.Xline11_y - k_mod_temp
+                        jishuxian_k = line2.Top - line1.Top - XLine.Xline11_y - k_mod_temp
                         b = draw_beg
                         For c = 0 To view_i
                             If (b + c) <= iii Then

@@ -209,7 +209,7 @@ Partial Public Class Form1
                     ' A segment is drawn only when both ends lie strictly between the top gridline
                     ' and line1.Top. Averages outside the visible price range are dropped rather
                     ' than clipped.
-                    If ko2 > XLine.xline11_y And ko3 > XLine.xline11_y Then
+                    If ko2 > XLine.Xline11_y And ko3 > XLine.Xline11_y Then
                         If ko2 < line1.Top And ko3 < line1.Top Then
                             e.Graphics.DrawLine(Pens.White, ko1, ko2, ko1 - picture_step, ko3)
                         End If
@@ -219,7 +219,7 @@ Partial Public Class Form1
                 ko2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_10days(i + jjj)
                 ko3 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_10days(i + 1 + jjj)
                 If (i + jjj + 1 + 10) < iii Then
-                    If ko2 > XLine.xline11_y And ko3 > XLine.xline11_y Then
+                    If ko2 > XLine.Xline11_y And ko3 > XLine.Xline11_y Then
                         If ko2 < line1.Top And ko3 < line1.Top Then
                             e.Graphics.DrawLine(Pens.LightSkyBlue, ko1, ko2, ko1 - picture_step, ko3)
                         End If
@@ -229,7 +229,7 @@ Partial Public Class Form1
                 ko2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_30days(i + jjj)
                 ko3 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_30days(i + 1 + jjj)
                 If (i + jjj + 1 + 30) < iii Then
-                    If ko2 > XLine.xline11_y And ko3 > XLine.xline11_y Then
+                    If ko2 > XLine.Xline11_y And ko3 > XLine.Xline11_y Then
                         If ko2 < line1.Top And ko3 < line1.Top Then
                             e.Graphics.DrawLine(Pens.Lime, ko1, ko2, ko1 - picture_step, ko3)
                         End If
@@ -239,7 +239,7 @@ Partial Public Class Form1
                 ko2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_60days(i + jjj)
                 ko3 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_60days(i + 1 + jjj)
                 If (i + jjj + 1 + 60) < iii Then
-                    If ko2 > XLine.xline11_y And ko3 > XLine.xline11_y Then
+                    If ko2 > XLine.Xline11_y And ko3 > XLine.Xline11_y Then
                         If ko2 < line1.Top And ko3 < line1.Top Then
                             e.Graphics.DrawLine(Pens.Fuchsia, ko1, ko2, ko1 - picture_step, ko3)
                         End If
@@ -249,7 +249,7 @@ Partial Public Class Form1
                 ko2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_120days(i + jjj)
                 ko3 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_120days(i + 1 + jjj)
                 If (i + jjj + 120 + 1) < iii Then
-                    If ko2 > XLine.xline11_y And ko3 > XLine.xline11_y Then
+                    If ko2 > XLine.Xline11_y And ko3 > XLine.Xline11_y Then
                         If ko2 < line1.Top And ko3 < line1.Top Then
                             e.Graphics.DrawLine(Pens.Cyan, ko1, ko2, ko1 - picture_step, ko3)
                         End If
@@ -259,7 +259,7 @@ Partial Public Class Form1
                 ko2 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_250days(i + jjj)
                 ko3 = y00 - Pic1_DrawKline_high_Mod_Price_k * price_250days(i + 1 + jjj)
                 If (i + jjj + 1 + 250) < iii Then
-                    If ko2 > XLine.xline11_y And ko3 > XLine.xline11_y Then
+                    If ko2 > XLine.Xline11_y And ko3 > XLine.Xline11_y Then
                         If ko2 < line1.Top And ko3 < line1.Top Then
                             e.Graphics.DrawLine(Pens.Firebrick, ko1, ko2, ko1 - picture_step, ko3)
                         End If
