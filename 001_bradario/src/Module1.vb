@@ -467,7 +467,7 @@ Module Module1
     Public Sub Data_Initialize_OnlyReadnew_data_free(ByVal tcode As String, ByVal t复权 As String, ByVal t周期 As String)
         Dim i, k, d As Integer
         Dim v_open(11580), v_high(11580), v_low(11580), v_close(11580), v_vol(11580), v_amount(11580) As Double
-        Dim aaaa(11580), dddd(11580) As Double
+        Dim Q_p(11580), Q_vol2(11580) As Double
         Dim ch(11580) As dsc_pow_type
         Dim pss(3000) As String, psg(3000), ppg(3000), pgj(3000), pfh(3000) As Double
         Dim psn As Integer
@@ -477,7 +477,6 @@ Module Module1
         Dim zdate, zdate1, zdate3 As DateTime
         Dim aflag As Boolean
         Dim xj As Double
-        Dim sx As Double
         aflag = False
         picture_beg = 0 '    0 开始点的坐标
         draw_beg = 1 '    1 开始点的记录号  应使用picture_beg+draw_beg=1个数据
@@ -606,8 +605,8 @@ Module Module1
                     If psn > 0 Then
 
                         For i = 0 To iii
-                            aaaa(i) = 1
-                            dddd(i) = 1
+                            Q_p(i) = 1
+                            Q_vol2(i) = 1
                         Next
 
                         For i1 = 1 To psn
@@ -621,10 +620,10 @@ Module Module1
                                     ' turned into an ex-right reference price: subtract the
                                     ' dividend, add the rights-issue cost, then divide by the new
                                     ' share count. Example: prev 10, fh 0.1, sg 0.5, pg 0 gives
-                                    ' (10 - 0.1) / 1.5 = 6.6, so aaaa = 10 / 6.6 ≈ 1.515 and dddd
+                                    ' (10 - 0.1) / 1.5 = 6.6, so Q_p = 10 / 6.6 ≈ 1.515 and Q_vol2
                                     ' = 1 / 1.5 ≈ 0.667.
-                                    aaaa(i) = v_close(i - 1) / ((v_close(i - 1) - pfh(i1) + ppg(i1) * pgj(i1)) / (1.0# + psg(i1) + ppg(i1)))
-                                    dddd(i) = 1.0# / (1.0# + psg(i1) + ppg(i1))
+                                    Q_p(i) = v_close(i - 1) / ((v_close(i - 1) - pfh(i1) + ppg(i1) * pgj(i1)) / (1.0# + psg(i1) + ppg(i1)))
+                                    Q_vol2(i) = 1.0# / (1.0# + psg(i1) + ppg(i1))
 
                                 Else
 
@@ -651,39 +650,36 @@ Module Module1
                                         ' A value of 1 means no factor has been set on this bar
                                         ' yet. Otherwise the second event's factors are multiplied
                                         ' into the existing ones.
-                                        If aaaa(i) = 1 Then
-                                            aaaa(i) = v_close(i - 1) / ((v_close(i - 1) - pfh(i1) + ppg(i1) * pgj(i1)) / (1.0# + psg(i1) + ppg(i1)))
-                                            dddd(i) = 1.0# / (1.0# + psg(i1) + ppg(i1))
+                                        If Q_p(i) = 1 Then
+                                            Q_p(i) = v_close(i - 1) / ((v_close(i - 1) - pfh(i1) + ppg(i1) * pgj(i1)) / (1.0# + psg(i1) + ppg(i1)))
+                                            Q_vol2(i) = 1.0# / (1.0# + psg(i1) + ppg(i1))
                                         Else
-                                            xj = aaaa(i)
-                                            aaaa(i) = xj * (v_close(i - 1) / ((v_close(i - 1) - pfh(i1) + ppg(i1) * pgj(i1)) / (1.0# + psg(i1) + ppg(i1))))
-                                            sx = dddd(i)
-                                            dddd(i) = dddd(i) * 1.0# / (1.0# + psg(i1) + ppg(i1))
+                                            Q_p(i) = Q_p(i) * (v_close(i - 1) / ((v_close(i - 1) - pfh(i1) + ppg(i1) * pgj(i1)) / (1.0# + psg(i1) + ppg(i1))))
+                                            Q_vol2(i) = Q_vol2(i) * 1.0# / (1.0# + psg(i1) + ppg(i1))
                                         End If
                                     End If
 
                                 End If
                             End If
                         Next
-                        ' Running product, so aaaa(i) covers every event up to day i. aaaa(0) and
-                        ' dddd(0) are 1 from the loop starting at 0, which keeps i = 1 valid.
+                        ' Running product, so Q_p(i) covers every event up to day i. Q_p(0) and
+                        ' Q_vol2(0) are 1 from the loop starting at 0, which keeps i = 1 valid.
                         For i = 1 To iii
-                            aaaa(i) = aaaa(i) * aaaa(i - 1)
-                            dddd(i) = dddd(i) * dddd(i - 1)
+                            Q_p(i) = Q_p(i) * Q_p(i - 1)
+                            Q_vol2(i) = Q_vol2(i) * Q_vol2(i - 1)
                         Next
                         xj = v_close(iii)
 
                         For i = 1 To iii
-                            v_open(i) = v_open(i) * aaaa(i)
-                            v_high(i) = v_high(i) * aaaa(i)
-                            v_low(i) = v_low(i) * aaaa(i)
-                            v_close(i) = v_close(i) * aaaa(i)
-                            ' The dddd(i) / dddd(iii) ratio leaves the newest volume unchanged and
-                            ' scales earlier volumes up. Example: dddd 1 before an event and 0.667
+                            v_open(i) = v_open(i) * Q_p(i)
+                            v_high(i) = v_high(i) * Q_p(i)
+                            v_low(i) = v_low(i) * Q_p(i)
+                            v_close(i) = v_close(i) * Q_p(i)
+                            ' The Q_vol2(i) / Q_vol2(iii) ratio leaves the newest volume unchanged and
+                            ' scales earlier volumes up. Example: Q_vol2 1 before an event and 0.667
                             ' after it, so the earlier bars are multiplied by 1.5. Amount is left
                             ' as is.
-                            v_vol(i) = v_vol(i) * dddd(i) / dddd(iii)
-                            v_amount(i) = v_amount(i)
+                            v_vol(i) = v_vol(i) * Q_vol2(i) / Q_vol2(iii)
 
                         Next
 

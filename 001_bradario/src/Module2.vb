@@ -1190,9 +1190,7 @@ continue7:
                                             Q_p_new(i) = price_new(i - 1) / ((price_new(i - 1) - fh(i1) + pg(i1) * pgj(i1)) / (1 + sg(i1) + pg(i1)))
                                             Q_vol2_new(i) = 1 / (1 + sg(i1) + pg(i1))
                                         Else
-                                            fprice = Q_p_new(i)
-                                            Q_p_new(i) = fprice * (price_new(i - 1) / ((price_new(i - 1) - fh(i1) + pg(i1) * pgj(i1)) / (1 + sg(i1) + pg(i1))))
-                                            fprice = Q_vol2_new(i)
+                                            Q_p_new(i) = Q_p_new(i) * (price_new(i - 1) / ((price_new(i - 1) - fh(i1) + pg(i1) * pgj(i1)) / (1 + sg(i1) + pg(i1))))
                                             Q_vol2_new(i) = Q_vol2_new(i) * 1 / (1 + sg(i1) + pg(i1))
                                         End If
                                     End If
@@ -1486,9 +1484,7 @@ continue7:
                                             Q_p_new(i) = price_new(i - 1) / ((price_new(i - 1) - fh(i1) + pg(i1) * pgj(i1)) / (1 + sg(i1) + pg(i1)))
                                             Q_vol2_new(i) = 1 / (1 + sg(i1) + pg(i1))
                                         Else
-                                            fprice = Q_p_new(i)
-                                            Q_p_new(i) = fprice * (price_new(i - 1) / ((price_new(i - 1) - fh(i1) + pg(i1) * pgj(i1)) / (1 + sg(i1) + pg(i1))))
-                                            fprice = Q_vol2_new(i)
+                                            Q_p_new(i) = Q_p_new(i) * (price_new(i - 1) / ((price_new(i - 1) - fh(i1) + pg(i1) * pgj(i1)) / (1 + sg(i1) + pg(i1))))
                                             Q_vol2_new(i) = Q_vol2_new(i) * 1 / (1 + sg(i1) + pg(i1))
                                         End If
                                     End If
